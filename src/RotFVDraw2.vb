@@ -1,7 +1,7 @@
 Option Explicit On
 ''' <summary>
-''' This dialog edits the element picked by KmouseElem, or the restraint or spring entries on its
-''' two nodes. Edits go directly into the shared model arrays.
+''' This dialog edits the element picked by KmouseElem, or the restraint, spring or damper entries
+''' on its two nodes. Edits go directly into the shared model arrays.
 ''' </summary>
 Public Class RotFVDraw2
 
@@ -530,8 +530,8 @@ Public Class RotFVDraw2
 
     '${b}[ボタン類]
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' KmouseDset picks the table: 1 is the element, 2 is restraints, 3 is springs. Any other
-        ' value stores nothing.
+        ' KmouseDset picks the table: 1 is the element, 2 is restraints, 3 is springs, 4 is
+        ' dampers. Any other value stores nothing.
         Select Case KmouseDset
             Case 1
                 Call EDatStore()
@@ -540,6 +540,7 @@ Public Class RotFVDraw2
             Case 3
                 Call SDatStore()
             Case 4
+                Call DampDatStore()
         End Select
         ' KmouseDchange is set only on confirm. Button2 closes without changing it.
         KmouseDchange = 1
@@ -564,6 +565,8 @@ Public Class RotFVDraw2
                 Call SsetCheck()
                 Call SDatDisp()
             Case 4
+                Call DsetCheck()
+                Call DampDatDisp()
         End Select
     End Sub
 

@@ -108,6 +108,10 @@ Public Class RotFVPos5
         End If
         '
         If ik = 0 Then
+            ' Every view starts from the whole model, so a zoom in one view does not narrow the next.
+            Npoint = Nelem + 1
+            Elem3DPrep()
+            ReDim Tdisp(Npoint, 2)
             Select Case KindPost
                 Case 4
                 Case 1

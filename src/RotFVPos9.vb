@@ -198,7 +198,7 @@ Public Class RotFVPos9
             End If
 
             ' モデルの回転
-            Call ModelTrans(Npoint, Xmodel, Ymodel, Zmodel)
+            Call ModelTransA(Npoint)
 
         End If
 
