@@ -75,7 +75,7 @@ Public Class AnalDat6
         Dim strData As String
         Dim strarr() As String
 
-        Dim i, j, k, n, m As Integer
+        Dim i, j, k, n, m, mpropb As Integer
 
         'ファイルストリーム作成
         sr = New System.IO.StreamReader(fxx)
@@ -126,7 +126,10 @@ Public Class AnalDat6
         Ndim = CInt(strarr(1))
         strData = sr.ReadLine
         strarr = strData.Split(New Char() {","c})
-        Mprop = CInt(strarr(1))
+        mpropb = CInt(strarr(1))
+        ' As in DfileInputU, Mprop is always 5; the file's count only decides how many material
+        ' columns are read.
+        Mprop = 5
 
         ' Arrays are 1-based and index 0 is unused. Xdata has one more node than elements: 10
         ' elements give 11 coordinates.
@@ -197,7 +200,7 @@ Public Class AnalDat6
         For j = 1 To Nmat
             strData = sr.ReadLine
             strarr = strData.Split(New Char() {","c})
-            For i = 1 To Mprop
+            For i = 1 To mpropb
                 DataMat(j, i) = CSng(strarr(i))
             Next i
         Next j

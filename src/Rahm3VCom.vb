@@ -1329,9 +1329,9 @@ Next1:
     End Sub
     Public Sub FileName(ByVal fxx As String, ByRef fxb As String)                ' ファイル名のドットから左側を示す。
         Dim i As Integer
-        ' Cuts at the first dot anywhere in fxx, including a dot in a folder name.
-        i = InStr(fxx, ".")
-        If i > 0 Then
+        ' Cuts at the last dot of the file name itself, so a dot in a folder name is kept.
+        i = InStrRev(fxx, ".")
+        If i > InStrRev(fxx, "") And i > InStrRev(fxx, "/") Then
             fxb = Left(fxx, i - 1)
         Else
             fxb = fxx

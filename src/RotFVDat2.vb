@@ -137,9 +137,11 @@ Public Class RotFVDat2
 
         Dim i, j, n1, n2 As Integer
         ' n2 must equal numc in PasteTreat for the same stage, and n1 must match the row count at
-        ' paste time, or the loop goes outside DataBuf. Stage 0 has no case here, so n1 and n2
-        ' stay 0 and nothing is restored.
+        ' paste time, or the loop goes outside DataBuf.
         Select Case KStage
+            Case 0 '要素データ
+                n1 = Nelem - 1
+                n2 = 7
             Case 2 '剛性円板要素
                 n1 = Ndisc - 1
                 n2 = 9

@@ -81,7 +81,7 @@ Public Class RotFVMenu
         msg = msg + Cr + Cr + m5 + Cr + m5a + Cr + Cr + m6 + Cr + m7
         Label1.Text = msg + Cr + Cr + m8
 
-        Ndim = 8 : Mprop = 4
+        Ndim = 8 : Mprop = 5
         ' Backup defaults to on before OptFileIn runs, so the check mark below follows whatever
         ' value is left after the option read.
         KdataBackup = 1 : OptFileIn()
