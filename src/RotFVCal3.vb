@@ -187,10 +187,10 @@ Public Class RotFVCal3
 		Ec(7, 14) = te3 : Ec(9, 12) = a1 : Ec(9, 14) = a3
 		Ec(11, 16) = a3 : Ec(13, 16) = a4
 		' The gyroscopic terms couple odd rows with even columns. This fills the matching
-		' even-row, odd-column entries one row down and one column back.
+		' even-row, odd-column entries one row down and one column back, with the opposite sign.
 		For ma = 1 To 15 Step 2
 			For mc = ma + 1 To 16
-				Ec(ma + 1, mc - 1) = Ec(ma, mc)
+				Ec(ma + 1, mc - 1) = -Ec(ma, mc)
 			Next mc
 		Next ma
 		' The three parts are summed in the upper triangle and then mirrored, so the final Ek
@@ -264,8 +264,8 @@ Public Class RotFVCal3
 		For kr = 1 To Ndamp
 			ik = 8 * (KPdamp(kr) - 1)
 			For ll = 1 To 2
-				dd = aa * Cdamp(kr, ll) : ik = ik + 1 : Tk(ik, 9) = Tk(ik, 9) + dd
-				ik = ik + 1 : Tk(ik, 7) = Tk(ik, 7) - dd
+				dd = aa * Cdamp(kr, ll) : ik = ik + 1 : Tk(ik, 17) = Tk(ik, 17) + dd
+				ik = ik + 1 : Tk(ik, 15) = Tk(ik, 15) - dd
 			Next ll
 		Next kr
 	End Sub
@@ -342,39 +342,34 @@ Public Class RotFVCal3
 		For kd = 1 To Ndisc
 			'    ｲﾅｰｼｬ-ﾏﾄﾘｯｸｽ-M1 & M2 の設定
 			m0 = DiscProp(kd, 1) : ro = DiscProp(kd, 2) : h0 = DiscProp(kd, 3)
-			' The entries below are assigned, not added, so each replaces whatever was already
-			' in that Tk cell.
-			r1 = -dd * dd * m0 : r2 = dd * dd * h0
+			' The entries below are added to the shaft's own terms in the band (diagonal in column
+			' 16): -Ω²·m and -Ω²·Id on the diagonal, and the gyroscopic Ω²·Ip pairs.
+			r1 = -dd * dd * m0 : r2 = dd * dd * ro
 			mp = 8 * (KPdisc(kd) - 1)
 			'    左上部ｺｰﾅー
 			For jd = 1 To 4
-				id = mp + jd : Tk(id, 8) = r1
+				id = mp + jd : Tk(id, 16) = Tk(id, 16) + r1
 			Next
 			'    右下部ｺｰﾅｰ(その1; M1の ep1,p2,ep3,ep4 毎に)
 			For jd = 5 To 8
-				id = mp + jd
-				If (id Mod 2 > 0) Then 'id が奇数のとき
-					Tk(id, 9) = r2
-				Else                  'id が偶数のとき
-					Tk(id, 7) = -r2
-				End If
+				id = mp + jd : Tk(id, 16) = Tk(id, 16) - dd * dd * h0
 			Next
 			'     右下部ｺｰﾅｰ(その2;M2の ep1,p2 毎に)
 			For jd = 5 To 6
 				id = mp + jd
 				If (jd = 5) Then
-					Tk(id, 11) = r2
+					Tk(id, 19) = Tk(id, 19) + r2
 				Else
-					Tk(id, 9) = -r2
+					Tk(id, 17) = Tk(id, 17) - r2
 				End If
 			Next
 			'     右下部ｺｰﾅｰ(その3;M2の ep3,p4 毎に)
 			For jd = 7 To 8
 				id = mp + jd
 				If (jd = 7) Then
-					Tk(id, 7) = -r2
+					Tk(id, 15) = Tk(id, 15) - r2
 				Else
-					Tk(id, 5) = r2
+					Tk(id, 13) = Tk(id, 13) + r2
 				End If
 			Next
 
@@ -498,7 +493,7 @@ Public Class RotFVCal3
 			ik = 8 * (ii - 1)
 			For i = 1 To 4
 				mm = mm + 1 : ik = ik + 1
-				NPrefer(mm) = ik : Efb(mm) = RP(mm)
+				NPrefer(mm) = ik : Efb(mm) = RP(4 * (ii - 1) + i)
 			Next i
 		Next j
 		For j = 1 To 8
@@ -1015,8 +1010,8 @@ l0:				Next i
 		For ii = 1 To Nspring
 			mp = 8 * (KPspring(ii) - 1)
 			For jd = 1 To 2
-				mp = mp + 1 : Tk(mp, 8) = Tk(mp, 8) - Cspring(ii, jd)
-				mp = mp + 1 : Tk(mp, 8) = Tk(mp, 8) - Cspring(ii, jd)
+				mp = mp + 1 : Tk(mp, 16) = Tk(mp, 16) - Cspring(ii, jd)
+				mp = mp + 1 : Tk(mp, 16) = Tk(mp, 16) - Cspring(ii, jd)
 			Next jd
 		Next ii
 	End Sub
@@ -1097,39 +1092,34 @@ l0:				Next i
 		For jw = 1 To Nwheel
 			m0 = WheelProp(jw, 1) : i0 = WheelProp(jw, 3)
 			ro = WheelProp(jw, 2)
-			' The entries below are assigned, not added, so each replaces whatever was already
-			' in that Tk cell.
-			r1 = -dd * dd * m0 : r2 = dd * dd * i0
+			' The entries below are added to the shaft's own terms in the band (diagonal in column
+			' 16): -Ω²·m and -Ω²·Id on the diagonal, and the gyroscopic Ω²·Ip pairs.
+			r1 = -dd * dd * m0 : r2 = dd * dd * ro
 			mp = 8 * (KPwheel(jw) - 1)
 			'      左上部の設定
 			For jd = 1 To 4
-				id = mp + jd : Tk(id, 8) = r1
+				id = mp + jd : Tk(id, 16) = Tk(id, 16) + r1
 			Next jd
 			'      右下部の設定（その1;M1の ep1,p2,ep3,ep4 毎に設定）
 			For jd = 5 To 8
-				id = mp + jd
-				If (id Mod 2 > 0) Then
-					Tk(id, 9) = r2
-				Else
-					Tk(id, 7) = -r2
-				End If
+				id = mp + jd : Tk(id, 16) = Tk(id, 16) - dd * dd * i0
 			Next jd
 			'      右下部の設定（その2;M2の ep1,p2 毎に設定）
 			For jd = 5 To 6
 				id = mp + jd
 				If (jd = 5) Then
-					Tk(id, 11) = r2
+					Tk(id, 19) = Tk(id, 19) + r2
 				Else
-					Tk(id, 9) = -r2
+					Tk(id, 17) = Tk(id, 17) - r2
 				End If
 			Next jd
 			'      右下部の設定（その3;M2の ep3,p4 毎に設定）
 			For jd = 7 To 8
 				id = mp + jd
 				If (jd = 7) Then
-					Tk(id, 7) = -r2
+					Tk(id, 15) = Tk(id, 15) - r2
 				Else
-					Tk(id, 5) = r2
+					Tk(id, 13) = Tk(id, 13) + r2
 				End If
 			Next jd
 			'        遠心力による荷重
