@@ -1331,7 +1331,7 @@ Next1:
         Dim i As Integer
         ' Cuts at the last dot of the file name itself, so a dot in a folder name is kept.
         i = InStrRev(fxx, ".")
-        If i > InStrRev(fxx, "") And i > InStrRev(fxx, "/") Then
+        If i > InStrRev(fxx, "\") And i > InStrRev(fxx, "/") Then
             fxb = Left(fxx, i - 1)
         Else
             fxb = fxx

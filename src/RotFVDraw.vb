@@ -904,7 +904,6 @@ Public Class RotFVDraw
         ' Prints at a fixed 600 x 450 in page units whatever the window size. It uses the stored
         ' bitmap, without wheel zoom or pan.
         gr.DrawImage(PictureBox1.Image, 20, 40, 600, 450)
-        gr.Dispose()
 
     End Sub
 

@@ -1139,7 +1139,6 @@ Public Class RotFVPos3
         gr.DrawString(ton, font10, blackBrush, 20, 100)
 
         gr.DrawImage(PictureBox1.Image, 20, 120, 600, 450)
-        gr.Dispose()
     End Sub
 
     Private Sub RotFVPos3_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown

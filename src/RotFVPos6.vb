@@ -1192,8 +1192,6 @@ Public Class RotFVPos6
         ' Prints the bitmap as drawn, without screen zoom or pan, stretched to 600 x 450 page
         ' units whatever its size.
         gr.DrawImage(PictureBox1.Image, 20, 120, 600, 450)
-
-        gr.Dispose()
     End Sub
 
     Private Sub RadioButton3_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -1,0 +1,41 @@
+Imports System.IO
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Shared set-up: a fresh work folder with a copy of the example model, and the main menu as the
+''' program starts it.
+''' </summary>
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Protected ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "rotatvib-test-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly Example As String
+    Protected ReadOnly Main As RotFVMenu
+
+    Protected Sub New()
+        Directory.CreateDirectory(Work)
+        Example = Path.Combine(Work, "shaft.dat")
+        File.Copy(Path.Combine(Root(), "examples", "shaft.dat"), Example)
+        Fm = "" : Fy = "" : KdataChange = 0
+        Main = New RotFVMenu()
+        Ui.Run(Sub() Main.Show())
+    End Sub
+
+    Protected Shared Function Root() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(d, "examples", "shaft.dat"))
+            d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Return d
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.CloseAll()
+        KdataChange = 0
+        Try
+            Directory.Delete(Work, True)
+        Catch
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,72 @@
+Imports System.Reflection
+
+''' <summary>
+''' Answers the modal dialogs that the program opens while a test step runs, as a user would: a
+''' message box is read and its button clicked, a file dialog gets a file name and its OK button.
+''' </summary>
+Friend Module Ui
+    Private ReadOnly Answers As New Queue(Of String)
+    ''' <summary>Caption and text of every message box shown, "caption|text".</summary>
+    Public ReadOnly Said As New List(Of String)
+
+    ''' <summary>
+    ''' Runs one step. Each answer is used in turn: a path for a file dialog ("" cancels it), or
+    ''' the text of the message-box button to click; with none left a message box gets its first
+    ''' button.
+    ''' </summary>
+    Public Sub Run(ByVal stepAction As Action, ByVal ParamArray answerList() As String)
+        Said.Clear() : Answers.Clear()
+        For Each a As String In answerList : Answers.Enqueue(a) : Next
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, AddressOf Tick
+        t.Start()
+        Try
+            stepAction()
+            Settle()
+        Finally
+            t.Stop() : t.Dispose()
+        End Try
+    End Sub
+
+    Public Sub Settle()
+        For i As Integer = 1 To 5
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                Said.Add(f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
+                Dim want As String = If(Answers.Count > 0 AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = Answers.Peek()), Answers.Dequeue(), Nothing)
+                For Each c As Control In f.Controls
+                    If TypeOf c Is Button AndAlso (want Is Nothing OrElse c.Text = want) Then CType(c, Button).PerformClick() : Exit For
+                Next
+                Exit Sub
+            ElseIf f.GetType().Name = "DialogForm" Then
+                Dim d As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                Dim path As String = If(Answers.Count > 0, Answers.Dequeue(), "")
+                If path = "" Then
+                    GetType(FileDialog).GetMethod("OnClickCancelButton", flags).Invoke(d, {Nothing, EventArgs.Empty})
+                Else
+                    CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = path
+                    GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(d, {Nothing, EventArgs.Empty})
+                End If
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The open form of type T that the program itself created.</summary>
+    Public Function Open(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) Not f.IsDisposed)
+    End Function
+
+    Public Sub CloseAll()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not x.IsDisposed).ToList()
+            f.Close()
+        Next
+        Settle()
+    End Sub
+End Module
