@@ -4,18 +4,6 @@ Imports System.Numerics
 Public Class CalcTests
     Inherits ProgramTest
 
-    ''' <summary>計算 > 強制振動計算の実行 through RotFVCalc and RotFVCal3, as the menu runs it.</summary>
-    Private Function Calculate(ByVal model As String, ByVal revMin As String, ByVal revMax As String, ByVal mesh As String) As String
-        Fm = model
-        Ui.Run(Sub() Main.MenuCal.PerformClick())
-        Dim calc As RotFVCalc = Ui.Open(Of RotFVCalc)()
-        calc.TextBox3.Text = revMin : calc.TextBox4.Text = revMax : calc.TextBox5.Text = mesh
-        calc.TextBox6.Text = "1"
-        Ui.Run(Sub() calc.Button1.PerformClick())
-        Assert.StartsWith("計算確認|計算が終了しました。", Ui.Said.Single())
-        Return Fy
-    End Function
-
     <Fact>
     Public Sub CentralDiscFollowsTheSingleMassResponseAndTheBeamMoment()
         ' Example: steel shaft d 0.02, L 1, simply supported; disc D 0.3, bore 0.02, t 0.05, e 1e-4.

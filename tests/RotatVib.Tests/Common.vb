@@ -30,6 +30,18 @@ Public MustInherit Class ProgramTest
         Return d
     End Function
 
+    ''' <summary>計算 > 強制振動計算の実行 through RotFVCalc and RotFVCal3, as the menu runs it.</summary>
+    Protected Function Calculate(ByVal model As String, ByVal revMin As String, ByVal revMax As String, ByVal mesh As String) As String
+        Fm = model
+        Ui.Run(Sub() Main.MenuCal.PerformClick())
+        Dim calc As RotFVCalc = Ui.Open(Of RotFVCalc)()
+        calc.TextBox3.Text = revMin : calc.TextBox4.Text = revMax : calc.TextBox5.Text = mesh
+        calc.TextBox6.Text = "1"
+        Ui.Run(Sub() calc.Button1.PerformClick())
+        Assert.StartsWith("計算確認|計算が終了しました。", Ui.Said.Single())
+        Return Fy
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.CloseAll()
         KdataChange = 0

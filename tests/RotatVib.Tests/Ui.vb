@@ -40,19 +40,16 @@ Friend Module Ui
             If f.GetType().Name = "MessageBoxForm" Then
                 Said.Add(f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
                 Dim want As String = If(Answers.Count > 0 AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = Answers.Peek()), Answers.Dequeue(), Nothing)
-                For Each c As Control In f.Controls
-                    If TypeOf c Is Button AndAlso (want Is Nothing OrElse c.Text = want) Then CType(c, Button).PerformClick() : Exit For
-                Next
+                Dim b As Button = f.Controls.OfType(Of Button)().First(Function(c) want Is Nothing OrElse c.Text = want)
+                ' Clicked after this tick returns, so a dialog that the click opens is answered too.
+                f.BeginInvoke(New Action(AddressOf b.PerformClick))
                 Exit Sub
             ElseIf f.GetType().Name = "DialogForm" Then
                 Dim d As Object = f.GetType().GetField("owner", flags).GetValue(f)
                 Dim path As String = If(Answers.Count > 0, Answers.Dequeue(), "")
-                If path = "" Then
-                    GetType(FileDialog).GetMethod("OnClickCancelButton", flags).Invoke(d, {Nothing, EventArgs.Empty})
-                Else
-                    CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = path
-                    GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(d, {Nothing, EventArgs.Empty})
-                End If
+                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = path
+                Dim handler As MethodInfo = GetType(FileDialog).GetMethod(If(path = "", "OnClickCancelButton", "OnClickOpenSaveButton"), flags)
+                f.BeginInvoke(New Action(Sub() handler.Invoke(d, {Nothing, EventArgs.Empty})))
                 Exit Sub
             End If
         Next
