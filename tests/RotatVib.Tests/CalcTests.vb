@@ -31,7 +31,7 @@ Public Class CalcTests
         Assert.True(moment(forces(0)) < 12 * E * I * delta * 0.01)
     End Sub
 
-    Private Const Overhung As String = "プログラム名,RotatForceVib
+    Friend Const Overhung As String = "プログラム名,RotatForceVib
 張出し円板
 要素数, 2
 剛性円板数, {0}
@@ -58,10 +58,10 @@ Public Class CalcTests
 減衰節点 (番号､節点番号､Ｃy、Ｃz）
  1,   3,   20,   20
 "
-    Private Const Disc As String = "剛性円板データ（円板番号、取付節点番号、密度、外径、内径、厚さ、e、φe、ψ、φi）
+    Friend Const Disc As String = "剛性円板データ（円板番号、取付節点番号、密度、外径、内径、厚さ、e、φe、ψ、φi）
  1,   3,   7850,   .25,   .01,   .02,   .0001,   0,   0,   0
 "
-    Private Const Ring As String = "剛性円輪データ
+    Friend Const Ring As String = "剛性円輪データ
 円輪番号=, 1,   取付節点番号=, 3
   密度、Lx、H、Hb1、Hb2、Hc1、Hc2
 7850,   .01,   .02,   0,   0,   0,   0

@@ -55,6 +55,11 @@ Friend Module Ui
         Next
     End Sub
 
+    ''' <summary>A mouse button pressed on a control at a point, as the control raises it.</summary>
+    Public Sub Press(ByVal target As Control, ByVal button As MouseButtons, ByVal x As Single, ByVal y As Single)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(button, 1, CInt(x), CInt(y), 0)})
+    End Sub
+
     ''' <summary>The open form of type T that the program itself created.</summary>
     Public Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) Not f.IsDisposed)
