@@ -460,7 +460,7 @@ Public Class RotFVDat2
                 ' For the restrained, spring and damper tables the store can delete rows with a
                 ' negative node number and lower the count, so numr is taken after the store.
                 EDatStore()
-                numr = Nelem
+                numr = Nelem - 1
                 numc = 7
             Case 2 '剛性円板要素
                 DiscDatStore()

@@ -9,12 +9,14 @@ Imports System.IO
 Public MustInherit Class ProgramTest
     Implements IDisposable
 
-    Protected ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "rotatvib-test-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "rotatvib.test-" & Guid.NewGuid().ToString("N"))
     Protected ReadOnly Example As String
     Protected ReadOnly Main As RotFVMenu
 
     Protected Sub New()
         Directory.CreateDirectory(Work)
+        ' Mono's file dialogs start on the desktop folder, which a bare test machine lacks.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Example = Path.Combine(Work, "shaft.dat")
         File.Copy(Path.Combine(Root(), "examples", "shaft.dat"), Example)
         Fm = "" : Fy = "" : KdataChange = 0

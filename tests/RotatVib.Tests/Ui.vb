@@ -34,9 +34,11 @@ Friend Module Ui
         Next
     End Sub
 
+    Private seenDialog As Form, seenTicks As Integer, seenPath As String
+
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             If f.GetType().Name = "MessageBoxForm" Then
                 Said.Add(f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
                 Dim want As String = If(Answers.Count > 0 AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = Answers.Peek()), Answers.Dequeue(), Nothing)
@@ -45,10 +47,14 @@ Friend Module Ui
                 f.BeginInvoke(New Action(AddressOf b.PerformClick))
                 Exit Sub
             ElseIf f.GetType().Name = "DialogForm" Then
+                ' The name is typed on the fifth look and confirmed on the tenth, so that the
+                ' dialog's folder reader has filled its view each time.
+                If f IsNot seenDialog Then seenDialog = f : seenTicks = 0 : seenPath = If(Answers.Count > 0, Answers.Dequeue(), "")
+                seenTicks += 1
                 Dim d As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                Dim path As String = If(Answers.Count > 0, Answers.Dequeue(), "")
-                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = path
-                Dim handler As MethodInfo = GetType(FileDialog).GetMethod(If(path = "", "OnClickCancelButton", "OnClickOpenSaveButton"), flags)
+                If seenTicks = 5 Then CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = seenPath
+                If seenTicks <> 10 Then Exit Sub
+                Dim handler As MethodInfo = GetType(FileDialog).GetMethod(If(seenPath = "", "OnClickCancelButton", "OnClickOpenSaveButton"), flags)
                 f.BeginInvoke(New Action(Sub() handler.Invoke(d, {Nothing, EventArgs.Empty})))
                 Exit Sub
             End If
@@ -56,8 +62,8 @@ Friend Module Ui
     End Sub
 
     ''' <summary>A mouse button pressed on a control at a point, as the control raises it.</summary>
-    Public Sub Press(ByVal target As Control, ByVal button As MouseButtons, ByVal x As Single, ByVal y As Single)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(button, 1, CInt(x), CInt(y), 0)})
+    Public Sub Press(ByVal target As Control, ByVal button As MouseButtons, ByVal x As Single, ByVal y As Single, Optional ByVal handler As String = "OnMouseDown")
+        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(button, 1, CInt(x), CInt(y), 0)})
     End Sub
 
     ''' <summary>The open form of type T that the program itself created.</summary>
