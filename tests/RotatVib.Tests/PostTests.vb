@@ -111,4 +111,25 @@ Public Class PostTests
         Assert.Equal("入力エラー|節点番号が間違っています！（1～5、20個まで）", Ui.Said.Single())
         Assert.False(File.Exists(csv))
     End Sub
+
+    <Fact>
+    Public Sub AnimationZoomKeepsTheRotatedView()
+        Post(Main.MenuAnim)
+        Dim view As RotFVPos9 = Ui.Open(Of RotFVPos9)()
+        Dim pic As PictureBox = view.PictureBox1
+        Dim key As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' Shift + drag along the top band turns the view about Z.
+        key.Invoke(view, {New KeyEventArgs(Keys.ShiftKey Or Keys.Shift)})
+        Ui.Press(pic, MouseButtons.Left, 100, 10)
+        Ui.Press(pic, MouseButtons.Left, 300, 10, "OnMouseMove")
+        Ui.Run(Sub() Ui.Press(pic, MouseButtons.Left, 300, 10, "OnMouseUp"))
+        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {New KeyEventArgs(Keys.ShiftKey)})
+        Dim turned As Single() = Ymodel.Concat(Zmodel).ToArray()
+        ' A rectangle over the whole picture, zoomed: the still view keeps that orientation.
+        Ui.Press(pic, MouseButtons.Left, 2, 2)
+        Ui.Press(pic, MouseButtons.Left, pic.Width - 2, pic.Height - 2, "OnMouseMove")
+        Ui.Run(Sub() Ui.Press(pic, MouseButtons.Left, pic.Width - 2, pic.Height - 2, "OnMouseUp"), "Yes")
+        Assert.Equal("画像の拡大|選択領域を拡大しますか？", Ui.Said.Single())
+        Assert.Equal(turned, Ymodel.Concat(Zmodel).ToArray())
+    End Sub
 End Class
