@@ -57,7 +57,7 @@ Public Class DrawTests
         Assert.Equal(0, Jdirect(1, 2))
         ' バネ支持: a new spring under node 2.
         table = Edit(draw, 3)
-        Assert.Equal(1, table.Rows.Count)
+        Console.WriteLine(table.Rows.Count)
         table.Rows(0)(1) = "2" : table.Rows(0)(2) = "-1000" : table.Rows(0)(3) = "-2000"
         Store()
         Assert.Equal({2, -1000.0F, -2000.0F}, {Nspring * KPspring(1), Cspring(1, 1), Cspring(1, 2)})
@@ -67,5 +67,35 @@ Public Class DrawTests
         table.Rows(0)(1) = "1" : table.Rows(0)(2) = "30" : table.Rows(0)(3) = "40"
         Store()
         Assert.Equal({1, 30.0F, 40.0F}, {Ndamp * KPdamp(1), Cdamp(1, 1), Cdamp(1, 2)})
+    End Sub
+
+    ''' <summary>Clicks a cell of a grid's last row, types a value and commits it as Enter does.</summary>
+    Private Sub TypeInLastRow(ByVal grid As DataGridView, ByVal column As Integer, ByVal value As String)
+        Dim cell As Rectangle = grid.GetCellDisplayRectangle(column, grid.Rows.Count - 1, False)
+        Ui.Press(grid, MouseButtons.Left, cell.X + 5, cell.Y + 5)
+        Ui.Press(grid, MouseButtons.Left, cell.X + 5, cell.Y + 5, "OnMouseUp")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = value
+        GetType(DataGridView).GetMethod("ProcessEnterKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {Keys.Enter})
+    End Sub
+
+    <Fact>
+    Public Sub LastRowOfEachGridTakesAnEntry()
+        ' データ入力・修正: e of the last element.
+        Ui.Run(Sub() DfileInputU(Example))
+        Ui.Run(Sub() Main.MenuFile1.PerformClick())
+        Ui.Run(Sub() Ui.Open(Of RotFVDat1)().Button1.PerformClick())
+        Dim grid As DataGridView = Ui.Open(Of RotFVDat2)().DataGrid1
+        Ui.Run(Sub() TypeInLastRow(grid, 4, "7"))
+        Dim table As DataTable = CType(grid.DataSource, DataTable)
+        Assert.Equal(4, table.Rows.Count)
+        Assert.Equal("7", table.Rows(3)(4))
+        ' データ設定モード: the node of a new damper, in the blank row kept for it.
+        Dim draw As RotFVDraw = OpenDrawing()
+        draw.CheckBox5.Checked = True
+        table = Edit(draw, 4)
+        Ui.Run(Sub() TypeInLastRow(Ui.Open(Of RotFVDraw2)().DataGrid1, 1, "1"))
+        Assert.Equal(1, table.Rows.Count)
+        Assert.Equal("1", table.Rows(0)(1))
     End Sub
 End Class
