@@ -57,7 +57,7 @@ Public Class DrawTests
         Assert.Equal(0, Jdirect(1, 2))
         ' バネ支持: a new spring under node 2.
         table = Edit(draw, 3)
-        Console.WriteLine(table.Rows.Count)
+        Assert.Equal(1, table.Rows.Count)
         table.Rows(0)(1) = "2" : table.Rows(0)(2) = "-1000" : table.Rows(0)(3) = "-2000"
         Store()
         Assert.Equal({2, -1000.0F, -2000.0F}, {Nspring * KPspring(1), Cspring(1, 1), Cspring(1, 2)})
