@@ -80,163 +80,165 @@ Public Class AnalDat6
         'ファイルストリーム作成
         sr = New System.IO.StreamReader(fxx)
 
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        ' On a wrong first or second field, the reader is closed and the sub returns with no
-        ' counts or arrays changed.
-        If (strarr(0) <> "プログラム名") Then
-            MsgBox("本ソフトのUTF-8データファイルとは違います！", 0 + 0, "データエラー")
-            sr.Close()
-            Exit Sub
-        End If
-
-        If (strarr(1) <> "RotatVib") Then
-            MsgBox("データファイルが違います！", 0 + 0, "データエラー")
-            sr.Close()
-            Exit Sub
-        End If
-
-        ' The counts follow in this fixed order: Title, Nelem, Ndisc, Nwheel, Nmat, Nbound,
-        ' Nspring, Ndamp, Ndim, Mprop.
-        strData = sr.ReadLine
-        Title = strData
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Nelem = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Ndisc = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Nwheel = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Nmat = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Nbound = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Nspring = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Ndamp = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        Ndim = CInt(strarr(1))
-        strData = sr.ReadLine
-        strarr = strData.Split(New Char() {","c})
-        mpropb = CInt(strarr(1))
-        ' As in DfileInputU, Mprop is always 5; the file's count only decides how many material
-        ' columns are read.
-        Mprop = 5
-
-        ' Arrays are 1-based and index 0 is unused. Xdata has one more node than elements: 10
-        ' elements give 11 coordinates.
-        ReDim NumMat(Nelem)
-        ReDim DataElem(Nelem, 4)
-        ReDim Xdata(Nelem + 1)
-        ReDim KPdisc(Ndisc)
-        ReDim DiscData(Ndisc, 8)
-        ReDim KPwheel(Nwheel)
-        ReDim WheelData(Nwheel, 17)
-        ReDim DataMat(Nmat, Mprop)
-        ReDim Nrest(Nbound)
-        ReDim Jdirect(Nbound, 2)
-        ReDim KPspring(Nspring)
-        ReDim Cspring(Nspring, 2)
-        ReDim KPdamp(Ndamp)
-        ReDim Cdamp(Ndamp, 2)
-
-        strData = sr.ReadLine 'ヘッダーのスキップ
-        For i = 1 To Nelem
+        Try
             strData = sr.ReadLine
             strarr = strData.Split(New Char() {","c})
-            NumMat(i) = CInt(strarr(1))
-        Next i
-        strData = sr.ReadLine 'ヘッダーのスキップ
-        For i = 1 To Nelem + 1
+            ' On a wrong first or second field, the reader is closed and the sub throws with no
+            ' counts or arrays changed, so the caller neither renames Fm nor lists the file.
+            If (strarr(0) <> "プログラム名") Then
+                MsgBox("本ソフトのUTF-8データファイルとは違います！", 0 + 0, "データエラー")
+                sr.Close()
+                Throw New System.IO.InvalidDataException(strarr(0))
+            End If
+
+            If (strarr(1) <> "RotatVib") Then
+                MsgBox("データファイルが違います！", 0 + 0, "データエラー")
+                sr.Close()
+                Throw New System.IO.InvalidDataException(strarr(1))
+            End If
+
+            ' The counts follow in this fixed order: Title, Nelem, Ndisc, Nwheel, Nmat, Nbound,
+            ' Nspring, Ndamp, Ndim, Mprop.
+            strData = sr.ReadLine
+            Title = strData
             strData = sr.ReadLine
             strarr = strData.Split(New Char() {","c})
-            Xdata(i) = CSng(strarr(1))
-        Next i
-        ' The disc, wheel, support, spring and damper sections, with their headers, are present
-        ' only when their count is positive. The element, node and material sections are always
-        ' read.
-        If (Ndisc > 0) Then
+            Nelem = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Ndisc = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Nwheel = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Nmat = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Nbound = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Nspring = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Ndamp = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            Ndim = CInt(strarr(1))
+            strData = sr.ReadLine
+            strarr = strData.Split(New Char() {","c})
+            mpropb = CInt(strarr(1))
+            ' As in DfileInputU, Mprop is always 5; the file's count only decides how many material
+            ' columns are read.
+            Mprop = 5
+
+            ' Arrays are 1-based and index 0 is unused. Xdata has one more node than elements: 10
+            ' elements give 11 coordinates.
+            ReDim NumMat(Nelem)
+            ReDim DataElem(Nelem, 4)
+            ReDim Xdata(Nelem + 1)
+            ReDim KPdisc(Ndisc)
+            ReDim DiscData(Ndisc, 8)
+            ReDim KPwheel(Nwheel)
+            ReDim WheelData(Nwheel, 17)
+            ReDim DataMat(Nmat, Mprop)
+            ReDim Nrest(Nbound)
+            ReDim Jdirect(Nbound, 2)
+            ReDim KPspring(Nspring)
+            ReDim Cspring(Nspring, 2)
+            ReDim KPdamp(Ndamp)
+            ReDim Cdamp(Ndamp, 2)
+
             strData = sr.ReadLine 'ヘッダーのスキップ
-            For j = 1 To Ndisc
+            For i = 1 To Nelem
                 strData = sr.ReadLine
                 strarr = strData.Split(New Char() {","c})
-                KPdisc(j) = CInt(strarr(1))
-                For i = 1 To 4
-                    DiscData(j, i) = CSng(strarr(i + 1))
-                Next i
-            Next j
-        End If
-        If (Nwheel > 0) Then
-            strData = sr.ReadLine 'ヘッダーのスキップ
-            ' Each wheel takes five lines: a line with the node in field 3, a header, 7 values
-            ' from field 0, a header, and 6 values stored at 8..13.
-            For j = 1 To Nwheel
-                strData = sr.ReadLine
-                strarr = strData.Split(New Char() {","c})
-                KPwheel(j) = CInt(strarr(3))
-                strData = sr.ReadLine 'ヘッダーのスキップ
-                strData = sr.ReadLine
-                strarr = strData.Split(New Char() {","c})
-                For i = 1 To 7
-                    WheelData(j, i) = CSng(strarr(i - 1))
-                Next i
-                strData = sr.ReadLine 'ヘッダーのスキップ
-                strData = sr.ReadLine
-                strarr = strData.Split(New Char() {","c})
-                For i = 8 To 13
-                    WheelData(j, i) = CSng(strarr(i - 8))
-                Next i
-            Next j
-        End If
-        strData = sr.ReadLine 'ヘッダーのスキップ
-        For j = 1 To Nmat
-            strData = sr.ReadLine
-            strarr = strData.Split(New Char() {","c})
-            For i = 1 To mpropb
-                DataMat(j, i) = CSng(strarr(i))
+                NumMat(i) = CInt(strarr(1))
             Next i
-        Next j
-
-        If (Nbound > 0) Then
             strData = sr.ReadLine 'ヘッダーのスキップ
-            For j = 1 To Nbound
+            For i = 1 To Nelem + 1
                 strData = sr.ReadLine
                 strarr = strData.Split(New Char() {","c})
-                Nrest(j) = CInt(strarr(1))
-                Jdirect(j, 1) = CInt(strarr(2))
-                Jdirect(j, 2) = CInt(strarr(3))
+                Xdata(i) = CSng(strarr(1))
+            Next i
+            ' The disc, wheel, support, spring and damper sections, with their headers, are present
+            ' only when their count is positive. The element, node and material sections are always
+            ' read.
+            If (Ndisc > 0) Then
+                strData = sr.ReadLine 'ヘッダーのスキップ
+                For j = 1 To Ndisc
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    KPdisc(j) = CInt(strarr(1))
+                    For i = 1 To 4
+                        DiscData(j, i) = CSng(strarr(i + 1))
+                    Next i
+                Next j
+            End If
+            If (Nwheel > 0) Then
+                strData = sr.ReadLine 'ヘッダーのスキップ
+                ' Each wheel takes five lines: a line with the node in field 3, a header, 7 values
+                ' from field 0, a header, and 6 values stored at 8..13.
+                For j = 1 To Nwheel
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    KPwheel(j) = CInt(strarr(3))
+                    strData = sr.ReadLine 'ヘッダーのスキップ
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    For i = 1 To 7
+                        WheelData(j, i) = CSng(strarr(i - 1))
+                    Next i
+                    strData = sr.ReadLine 'ヘッダーのスキップ
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    For i = 8 To 13
+                        WheelData(j, i) = CSng(strarr(i - 8))
+                    Next i
+                Next j
+            End If
+            strData = sr.ReadLine 'ヘッダーのスキップ
+            For j = 1 To Nmat
+                strData = sr.ReadLine
+                strarr = strData.Split(New Char() {","c})
+                For i = 1 To mpropb
+                    DataMat(j, i) = CSng(strarr(i))
+                Next i
             Next j
-        End If
-        If (Nspring > 0) Then
-            strData = sr.ReadLine 'ヘッダーのスキップ
-            For k = 1 To Nspring
-                strData = sr.ReadLine
-                strarr = strData.Split(New Char() {","c})
-                KPspring(k) = CInt(strarr(1))
-                Cspring(k, 1) = CSng(strarr(2))
-                Cspring(k, 2) = CSng(strarr(3))
-            Next k
-        End If
-        If (Ndamp > 0) Then
-            strData = sr.ReadLine 'ヘッダーのスキップ
-            For k = 1 To Ndamp
-                strData = sr.ReadLine
-                strarr = strData.Split(New Char() {","c})
-                KPdamp(k) = CInt(strarr(1))
-                Cdamp(k, 1) = CSng(strarr(2))
-                Cdamp(k, 2) = CSng(strarr(3))
-            Next k
-        End If
 
-        sr.Close()
+            If (Nbound > 0) Then
+                strData = sr.ReadLine 'ヘッダーのスキップ
+                For j = 1 To Nbound
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    Nrest(j) = CInt(strarr(1))
+                    Jdirect(j, 1) = CInt(strarr(2))
+                    Jdirect(j, 2) = CInt(strarr(3))
+                Next j
+            End If
+            If (Nspring > 0) Then
+                strData = sr.ReadLine 'ヘッダーのスキップ
+                For k = 1 To Nspring
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    KPspring(k) = CInt(strarr(1))
+                    Cspring(k, 1) = CSng(strarr(2))
+                    Cspring(k, 2) = CSng(strarr(3))
+                Next k
+            End If
+            If (Ndamp > 0) Then
+                strData = sr.ReadLine 'ヘッダーのスキップ
+                For k = 1 To Ndamp
+                    strData = sr.ReadLine
+                    strarr = strData.Split(New Char() {","c})
+                    KPdamp(k) = CInt(strarr(1))
+                    Cdamp(k, 1) = CSng(strarr(2))
+                    Cdamp(k, 2) = CSng(strarr(3))
+                Next k
+            End If
+        Finally
+            sr.Close()
+        End Try
 
         ' Ndim is set to 8 whatever the file held.
         Ndim = 8
@@ -305,9 +307,9 @@ Public Class AnalDat6
                 Case 2 'データ入力
                     Call DfileIn2()
             End Select
-            ' UFileA(0) carries the new name into UFileAddA. A file equal to UFileA(1) skips the
-            ' update.
-            If (Fm <> UFileA(1)) Then
+            ' UFileA(0) carries the new name into UFileAddA. A file equal to UFileA(1), or one
+            ' that failed to load (KfileOK 0), skips the update.
+            If (KfileOK > 0 And Fm <> UFileA(1)) Then
                 UFileA(0) = Fm
                 Call UFileAddA()
                 KnewUFileA = 1

@@ -172,9 +172,9 @@ Module Rahm3VCom
         ' Example: a model 1000 long with a peak displacement of 0.1 gives ratio 0.0001, so ra is
         ' 500. The result is 500, and 0.1 × 500 = 50 is 5% of 1000.
         ra = 0.05 / ratio
-        ' If the displacement already exceeds 5% of the length, the multiplier stays 1 and nothing
-        ' is magnified.
-        If ra < 1.0 Then
+        ' If the displacement already exceeds 5% of the length, or there is none (ratio 0 makes ra
+        ' infinite), the multiplier stays 1 and nothing is magnified.
+        If ra < 1.0 Or ratio = 0 Then
             ratio = 1
         Else
             If ra < 10 Then
@@ -334,38 +334,41 @@ Module Rahm3VCom
     Public Sub CfileDispU(ByVal fxx As String)
         Dim bufa As String, buf() As String, i As Integer
         Dim sr As New System.IO.StreamReader(fxx)
-        ' This loop has no end-of-file exit, so the file must contain a mesh line whose number
-        ' equals KmeshDisp.
-        Do
-            bufa = sr.ReadLine()
-            buf = bufa.Split(",")
-            If buf(0) = "回転数のメッシュ番号" Then
-                If CInt(buf(1)) = KmeshDisp Then
+        Try
+            ' This loop has no end-of-file exit of its own: at the end, Split on Nothing throws and
+            ' so does the row read after the next loop.
+            Do
+                bufa = sr.ReadLine()
+                buf = bufa.Split(",")
+                If buf(0) = "回転数のメッシュ番号" Then
+                    If CInt(buf(1)) = KmeshDisp Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Do
+                bufa = sr.ReadLine()
+                If bufa = "＊＊ 最大変位時の出力 ＊＊" Or bufa Is Nothing Then
                     Exit Do
                 End If
-            End If
-        Loop
-        Do
+            Loop
+            ' Four lines between the heading and the node rows are skipped, so the layout must match
+            ' exactly.
             bufa = sr.ReadLine()
-            If bufa = "＊＊ 最大変位時の出力 ＊＊" Then
-                Exit Do
-            End If
-        Loop
-        ' Four lines between the heading and the node rows are skipped, so the layout must match
-        ' exactly.
-        bufa = sr.ReadLine()
-        bufa = sr.ReadLine()
-        bufa = sr.ReadLine()
-        bufa = sr.ReadLine()
-        ' 固有値、固有ベクトルの読み込み
-        For i = 1 To Npoint
-            ' Field 0 is skipped. Fields 1 and 2 are taken as the Y and Z values of node i.
-            bufa = sr.ReadLine()                     ' 固有ベクトル
-            buf = bufa.Split(",")
-            Tdisp(i, 1) = CSng(buf(1))
-            Tdisp(i, 2) = CSng(buf(2))
-        Next
-        sr.Close()
+            bufa = sr.ReadLine()
+            bufa = sr.ReadLine()
+            bufa = sr.ReadLine()
+            ' 固有値、固有ベクトルの読み込み
+            For i = 1 To Npoint
+                ' Field 0 is skipped. Fields 1 and 2 are taken as the Y and Z values of node i.
+                bufa = sr.ReadLine()                     ' 固有ベクトル
+                buf = bufa.Split(",")
+                Tdisp(i, 1) = CSng(buf(1))
+                Tdisp(i, 2) = CSng(buf(2))
+            Next
+        Finally
+            sr.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' kb is 1-based and the palette repeats every 24. For example, kb 25 gives Black again. With
@@ -810,163 +813,167 @@ Next1:
         Dim bufa As String, buf() As String
         '
         Dim sr As New IO.StreamReader(fxx)
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        ' A file with the wrong first line is rejected before any global is changed.
-        If buf(0) <> "プログラム名" Then
-            MsgBox("本ソフトのUTF-8データファイルとは違います！", , "データエラー")
-            sr.Close()
-            Exit Sub
-        End If
-        If buf(1) <> "RotatForceVib" Then
-            MsgBox("データファイルが違います！", , "データエラー")
-            sr.Close()
-            Exit Sub
-        End If
-        Title = sr.ReadLine()
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Nelem = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Ndisc = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Nwheel = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Nmat = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Nbound = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Nspring = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Ndamp = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        Ndim = CInt(buf(1))
-        bufa = sr.ReadLine()
-        buf = bufa.Split(",")
-        mpropb = CInt(buf(1))
-        ' Mprop is always 5. The count stored in the file only decides how many material columns
-        ' are read; columns it does not cover stay 0 after ReDim.
-        Mprop = 5
-        '
-        ReDim NumMat(0 To Nelem)
-        ReDim DataElem(0 To Nelem, 0 To 4)
-        ReDim Xdata(0 To Nelem + 1)
-        ReDim KPdisc(0 To Ndisc)
-        ReDim DiscData(0 To Ndisc, 0 To 8)
-        ReDim KPwheel(0 To Nwheel)
-        ReDim WheelData(0 To Nwheel, 0 To 17)              ' 750216
-        ReDim DataMat(0 To Nmat, 0 To Mprop)        ' Ｅ，Ａ，ρ，ｇ
-        ReDim Nrest(0 To Nbound)
-        ReDim Jdirect(0 To Nbound, 0 To 2)
-        ReDim KPspring(0 To Nspring)
-        ReDim Cspring(0 To Nspring, 0 To 2)
-        ReDim KPdamp(0 To Ndamp)
-        ReDim Cdamp(0 To Ndamp, 0 To 2)
+        Try
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            ' A file with the wrong first line is rejected before any global is changed, and the
+            ' caller is told by the exception.
+            If buf(0) <> "プログラム名" Then
+                MsgBox("本ソフトのUTF-8データファイルとは違います！", , "データエラー")
+                sr.Close()
+                Throw New IO.InvalidDataException(buf(0))
+            End If
+            If buf(1) <> "RotatForceVib" Then
+                MsgBox("データファイルが違います！", , "データエラー")
+                sr.Close()
+                Throw New IO.InvalidDataException(buf(1))
+            End If
+            Title = sr.ReadLine()
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Nelem = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Ndisc = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Nwheel = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Nmat = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Nbound = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Nspring = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Ndamp = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            Ndim = CInt(buf(1))
+            bufa = sr.ReadLine()
+            buf = bufa.Split(",")
+            mpropb = CInt(buf(1))
+            ' Mprop is always 5. The count stored in the file only decides how many material columns
+            ' are read; columns it does not cover stay 0 after ReDim.
+            Mprop = 5
+            '
+            ReDim NumMat(0 To Nelem)
+            ReDim DataElem(0 To Nelem, 0 To 4)
+            ReDim Xdata(0 To Nelem + 1)
+            ReDim KPdisc(0 To Ndisc)
+            ReDim DiscData(0 To Ndisc, 0 To 8)
+            ReDim KPwheel(0 To Nwheel)
+            ReDim WheelData(0 To Nwheel, 0 To 17)              ' 750216
+            ReDim DataMat(0 To Nmat, 0 To Mprop)        ' Ｅ，Ａ，ρ，ｇ
+            ReDim Nrest(0 To Nbound)
+            ReDim Jdirect(0 To Nbound, 0 To 2)
+            ReDim KPspring(0 To Nspring)
+            ReDim Cspring(0 To Nspring, 0 To 2)
+            ReDim KPdamp(0 To Ndamp)
+            ReDim Cdamp(0 To Ndamp, 0 To 2)
 
-        ' 要素データ
-        bufa = sr.ReadLine()
-        ' The header line was just skipped. In each element row, fields 2 and 3 (node numbers) are
-        ' ignored because element i always joins nodes i and i+1.
-        For i = 1 To Nelem
+            ' 要素データ
             bufa = sr.ReadLine()
-            buf = bufa.Split(",")
-            NumMat(i) = CInt(buf(1))
-            For j = 0 To 3
-                DataElem(i, j + 1) = CSng(buf(j + 4))
-            Next
-        Next
-        ' 節点座標
-        bufa = sr.ReadLine()
-        For i = 1 To Nelem + 1
-            bufa = sr.ReadLine()
-            buf = bufa.Split(",")
-            Xdata(i) = CSng(buf(1))
-        Next
-        ' 剛性円盤
-        If Ndisc > 0 Then
-            bufa = sr.ReadLine()
-            For i = 1 To Ndisc
+            ' The header line was just skipped. In each element row, fields 2 and 3 (node numbers) are
+            ' ignored because element i always joins nodes i and i+1.
+            For i = 1 To Nelem
                 bufa = sr.ReadLine()
                 buf = bufa.Split(",")
-                KPdisc(i) = CInt(buf(1))
-                For j = 0 To 7
-                    DiscData(i, j + 1) = CSng(buf(j + 2))
+                NumMat(i) = CInt(buf(1))
+                For j = 0 To 3
+                    DataElem(i, j + 1) = CSng(buf(j + 4))
                 Next
             Next
-        End If
-        ' 剛性円輪の入力
-        If Nwheel > 0 Then                                         ' #1 742508
+            ' 節点座標
             bufa = sr.ReadLine()
-            For i = 1 To Nwheel
+            For i = 1 To Nelem + 1
                 bufa = sr.ReadLine()
                 buf = bufa.Split(",")
-                ' Each ring takes five lines. The first is an id line with the node in field 3,
-                ' then a label, seven values, another label, and ten values.
-                KPwheel(i) = CInt(buf(3))
+                Xdata(i) = CSng(buf(1))
+            Next
+            ' 剛性円盤
+            If Ndisc > 0 Then
                 bufa = sr.ReadLine()
-                bufa = sr.ReadLine()
-                buf = bufa.Split(",")
-                For j = 0 To 6
-                    WheelData(i, j + 1) = CSng(buf(j))
+                For i = 1 To Ndisc
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    KPdisc(i) = CInt(buf(1))
+                    For j = 0 To 7
+                        DiscData(i, j + 1) = CSng(buf(j + 2))
+                    Next
                 Next
+            End If
+            ' 剛性円輪の入力
+            If Nwheel > 0 Then                                         ' #1 742508
                 bufa = sr.ReadLine()
+                For i = 1 To Nwheel
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    ' Each ring takes five lines. The first is an id line with the node in field 3,
+                    ' then a label, seven values, another label, and ten values.
+                    KPwheel(i) = CInt(buf(3))
+                    bufa = sr.ReadLine()
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    For j = 0 To 6
+                        WheelData(i, j + 1) = CSng(buf(j))
+                    Next
+                    bufa = sr.ReadLine()
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    For j = 7 To 16
+                        WheelData(i, j + 1) = CSng(buf(j - 7))
+                    Next
+                Next
+            End If
+            ' 材料データ
+            bufa = sr.ReadLine()
+            For i = 1 To Nmat
                 bufa = sr.ReadLine()
                 buf = bufa.Split(",")
-                For j = 7 To 16
-                    WheelData(i, j + 1) = CSng(buf(j - 7))
+                For j = 1 To mpropb
+                    DataMat(i, j) = CSng(buf(j))
                 Next
             Next
-        End If
-        ' 材料データ
-        bufa = sr.ReadLine()
-        For i = 1 To Nmat
-            bufa = sr.ReadLine()
-            buf = bufa.Split(",")
-            For j = 1 To mpropb
-                DataMat(i, j) = CSng(buf(j))
-            Next
-        Next
-        ' 節点拘束(境界条件)
-        If Nbound > 0 Then
-            bufa = sr.ReadLine()
-            For i = 1 To Nbound
+            ' 節点拘束(境界条件)
+            If Nbound > 0 Then
                 bufa = sr.ReadLine()
-                buf = bufa.Split(",")
-                Nrest(i) = CInt(buf(1))
-                Jdirect(i, 1) = CInt(buf(2))
-                Jdirect(i, 2) = CInt(buf(3))
-            Next
-        End If
-        'バネ支持の入力
-        If Nspring > 0 Then
-            bufa = sr.ReadLine()
-            For i = 1 To Nspring
+                For i = 1 To Nbound
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    Nrest(i) = CInt(buf(1))
+                    Jdirect(i, 1) = CInt(buf(2))
+                    Jdirect(i, 2) = CInt(buf(3))
+                Next
+            End If
+            'バネ支持の入力
+            If Nspring > 0 Then
                 bufa = sr.ReadLine()
-                buf = bufa.Split(",")
-                KPspring(i) = CInt(buf(1))
-                Cspring(i, 1) = CSng(buf(2))
-                Cspring(i, 2) = CSng(buf(3))
-            Next
-        End If
-        ' 減衰の入力     150622
-        If Ndamp > 0 Then
-            bufa = sr.ReadLine()
-            For i = 1 To Ndamp
+                For i = 1 To Nspring
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    KPspring(i) = CInt(buf(1))
+                    Cspring(i, 1) = CSng(buf(2))
+                    Cspring(i, 2) = CSng(buf(3))
+                Next
+            End If
+            ' 減衰の入力     150622
+            If Ndamp > 0 Then
                 bufa = sr.ReadLine()
-                buf = bufa.Split(",")
-                KPdamp(i) = CInt(buf(1))
-                Cdamp(i, 1) = CSng(buf(2))
-                Cdamp(i, 2) = CSng(buf(3))
-            Next
-        End If
-        sr.Close()
+                For i = 1 To Ndamp
+                    bufa = sr.ReadLine()
+                    buf = bufa.Split(",")
+                    KPdamp(i) = CInt(buf(1))
+                    Cdamp(i, 1) = CSng(buf(2))
+                    Cdamp(i, 2) = CSng(buf(3))
+                Next
+            End If
+        Finally
+            sr.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Writes the layout that DfileInputU reads back. Str adds a leading space to non-negative
@@ -1850,7 +1857,7 @@ Next1:
 
         ' If the new file is found at slot i, entries 0 to i-1 shift down over it, which removes
         ' the old copy. For example, A, B, C with C added gives C, A, B.
-        For i = 2 To 6           '前回と同じfileなら１行前へ
+        For i = 1 To 6           '前回と同じfileなら１行前へ
             If UFileA(i) = UFileA(0) Then
                 For j = i - 1 To 0 Step -1
                     UFileA(j + 1) = UFileA(j)

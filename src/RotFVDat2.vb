@@ -627,7 +627,7 @@ Public Class RotFVDat2
                 End If
             Next
             Nspring = counter
-            Nspring = counter
+            Nspringb = counter
         End If
     End Sub
 

@@ -15,9 +15,12 @@ Public Class RotFVMenu
 
     ''' <summary>
     ''' Fm must hold the chosen recent path before AnalDat6 is created. InOut 0 opens that form in
-    ''' input mode.
+    ''' input mode. Unsaved changes are warned of first, as for ファイル読み込み.
     ''' </summary>
     Private Sub UFileAOpen(ByVal i As Integer)
+        Dim Ret As Integer
+        DataStoreCheck(Ret)
+        If Ret = 7 Then Exit Sub
         Fm = UFileA(i) : InOut = 0
         Dim RotatAnalDat As New AnalDat6
         RotatAnalDat.Show()

@@ -26,6 +26,27 @@ Public Class DataTests
         Nelem = 0
         Read(Main.UseFileA1, Example)
         Assert.Equal(4, Nelem)
+        ' With unsaved changes it asks first, and No keeps them.
+        KdataChange = 1
+        Ui.Run(Sub() Main.UseFileA1.PerformClick(), "No")
+        Assert.Equal("データ変更の警告|" & Example & "ファイルが変更されていますが、保存なしでよいですか？", Ui.Said.Single())
+        Assert.Equal(1, KdataChange)
+        Assert.Null(Ui.Open(Of AnalDat6)())
+    End Sub
+
+    <Fact>
+    Public Sub FileOfTheOtherFormatIsNeitherLoadedNorListed()
+        ' RotatVibファイルから入力 refuses a model file of this program.
+        Ui.Run(Sub() Main.MenuFile8.PerformClick(), Example)
+        Assert.Equal({"データエラー|データファイルが違います！", "ファイルエラー|入力データファイルを読み込めません！"}, Ui.Said)
+        Assert.Equal({Example, "0"}, {Fm, CStr(KdataChange)})
+        Assert.NotEqual(Example, UFileA(1))
+        ' ファイル読み込み refuses a RotatVib file.
+        Dim other As String = Path.Combine(Work, "rotor.dat")
+        File.WriteAllText(other, "プログラム名,RotatVib" & vbCrLf)
+        Ui.Run(Sub() Main.MenuFile0.PerformClick(), other)
+        Assert.Equal({"データエラー|データファイルが違います！", "ファイルエラー|入力データファイルを読み込めません！"}, Ui.Said)
+        Assert.NotEqual(other, UFileA(1))
     End Sub
 
     ''' <summary>Types rows into the table on show and marks it changed, as a click in the grid does.</summary>
@@ -147,6 +168,12 @@ Public Class DataTests
         Assert.Equal(total, Double.Parse(lines.Single(Function(l) l.StartsWith("＜総質量＞")).Split(","c)(1)), total * 0.00001)
         Assert.Equal(cg, Double.Parse(lines.Single(Function(l) l.StartsWith("＜重心のX座標＞")).Split(","c)(1)), 0.00001)
         Assert.StartsWith("計算確認|計算が終了しました。", Ui.Said.Single())
+        ' With no report file named, it says so.
+        Ui.Run(Sub() Main.MenuCalMass.PerformClick())
+        Dim mass As RotVMass = Ui.Open(Of RotVMass)()
+        mass.TextBox2.Text = ""
+        Ui.Run(Sub() mass.Button1.PerformClick())
+        Assert.Equal("ファイルエラー|計算結果ファイルに書き込めません！", Ui.Said.Single())
     End Sub
 
     <Fact>

@@ -53,7 +53,9 @@ Friend Module Ui
                 seenTicks += 1
                 Dim d As Object = f.GetType().GetField("owner", flags).GetValue(f)
                 If seenTicks = 5 Then CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(d), ComboBox).Text = seenPath
-                If seenTicks <> 10 Then Exit Sub
+                ' A dialog still open ten looks after its answer is cancelled.
+                If seenTicks > 10 Then seenPath = ""
+                If seenTicks Mod 10 <> 0 Then Exit Sub
                 Dim handler As MethodInfo = GetType(FileDialog).GetMethod(If(seenPath = "", "OnClickCancelButton", "OnClickOpenSaveButton"), flags)
                 f.BeginInvoke(New Action(Sub() handler.Invoke(d, {Nothing, EventArgs.Empty})))
                 Exit Sub
