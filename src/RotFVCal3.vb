@@ -949,7 +949,7 @@ Public Class RotFVCal3
 					"ピボット変数が０になりました。", 0, a0)
 				' A zero pivot stops the whole run, because the caller leaves the Load handler
 				' at once.
-				ierror = -1 : Exit Sub
+				ierror = -1 : r1.Dispose() : f0.Dispose() : b1.Dispose() : Exit Sub
 			Else
 				For i = 2 To lk
 					j = mh + i - 1
@@ -975,7 +975,7 @@ l0:				Next i
 				Application.DoEvents() : ic = 0
 			End If
 		Next k
-		r1.Dispose()
+		r1.Dispose() : f0.Dispose() : b1.Dispose()
 	End Sub
 	Private Sub Solver2(ByVal mh As Integer, ByVal nx As Integer)
 		Dim i, j, kp, lk, ls As Integer
@@ -1002,7 +1002,7 @@ l0:				Next i
 			' division is needed here. Tf ends up holding the solution.
 			Tf(i) = Tf(i) - buf
 		Next i
-		r1.Dispose()
+		r1.Dispose() : f0.Dispose() : b1.Dispose()
 	End Sub
 	'バネ定数のセット
 	Private Sub SpringSet1()
@@ -1175,7 +1175,14 @@ l0:				Next i
 		'　計算の実行
 		'------------------------------
 		ipitx = 16 : kpitx = 31 : Call InitialSet1() : Nbd = Nall
-		Call ResFile1U()
+		Try
+			Call ResFile1U()
+		Catch ex As Exception
+			MsgBox("計算結果ファイルに書き込めません！", , "ファイルエラー")
+			gx.Dispose() : g0.Dispose() : f0.Dispose() : b0.Dispose()
+			Me.Close()
+			Exit Sub
+		End Try
 		If Ndisc > 0 Then Call DiscPrep()
 		If Nwheel > 0 Then Call WheelPrep()
 
@@ -1247,7 +1254,9 @@ l0:				Next i
 				End If
 				If MeshRev = 0 Then ProgressBar1.Value = 20
 				Application.DoEvents()
-				Call Solver1(ierror, ipitx, Nbd) : If ierror < 0 Then Exit Sub
+				Call Solver1(ierror, ipitx, Nbd)
+				' The report written so far is kept, and the drawing objects are released.
+				If ierror < 0 Then SwK.Close() : gx.Dispose() : g0.Dispose() : f0.Dispose() : b0.Dispose() : Exit Sub
 
 				' Solver1 normalises only rows 1 to nx-1, so the last row is divided by its
 				' own diagonal here before back substitution starts from it.
@@ -1308,7 +1317,7 @@ l0:				Next i
 		ent = "計算が終了しました。"
 		ent = ent + vbCrLf + Rahm3VCom.CalcRes
 		Me.BringToFront() : MsgBox(ent, , "計算確認")
-		gx.Dispose() : g0.Dispose()
+		gx.Dispose() : g0.Dispose() : f0.Dispose() : b0.Dispose()
 		Me.Close()
 	End Sub
 End Class

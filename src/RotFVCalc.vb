@@ -178,9 +178,10 @@ Public Class RotFVCalc
         End If
         Fx = Rahm3VCom.DirOpen + "\RotFVCal.tmp"
 
+        Dim srh As System.IO.StreamReader = Nothing
         Try
             'コマンド入力ファイルオープン確認 
-            Dim srh As New System.IO.StreamReader(Fx)
+            srh = New System.IO.StreamReader(Fx)
             Fwork = srh.ReadLine()
             ' Saved values are reused only when they were stored for the same input file. Any read
             ' or conversion error is ignored, and values already read before the error stay set.
@@ -194,6 +195,8 @@ Public Class RotFVCalc
             srh.Close()
 
         Catch
+            ' The file is closed here too, so that 設定 can write it again.
+            If srh IsNot Nothing Then srh.Close()
         End Try
 
         TextBox3.Text = LTrim(Str(Rahm3VCom.RevMin))

@@ -286,7 +286,14 @@ Public Class RotVMass
             MsgBox("入力データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
             Exit Sub
         End If
-        Call CalcExe()
+        Try
+            ' The report file is written at the end of CalcExe.
+            Call CalcExe()
+        Catch ex As Exception
+            Me.Label2.Visible = False
+            MsgBox("計算結果ファイルに書き込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            Exit Sub
+        End Try
         MsgBox("計算が終了しました。" _
                & vbCrLf & "＜総質量＞" & Str(WTotal) & vbCrLf & "＜重心のX座標＞" & Str(XGS), MsgBoxStyle.OkOnly, "計算確認")
         Me.Close()

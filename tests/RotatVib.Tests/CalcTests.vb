@@ -100,7 +100,7 @@ Public Class CalcTests
     End Sub
 
     <Fact>
-    Public Sub MinimumAboveMaximumIsRefused()
+    Public Sub SettingsThatCannotRunAreRefused()
         Fm = Example
         Ui.Run(Sub() Main.MenuCal.PerformClick())
         Dim calc As RotFVCalc = Ui.Open(Of RotFVCalc)()
@@ -109,5 +109,10 @@ Public Class CalcTests
         Assert.Equal("データ入力エラー|回転数の設定が間違っています！", Ui.Said.Single())
         Assert.Null(Ui.Open(Of RotFVCal3)())
         Assert.False(File.Exists(Fy))
+        ' No report file named.
+        calc.TextBox3.Text = "1" : calc.TextBox4.Text = "5" : calc.TextBox2.Text = ""
+        Ui.Run(Sub() calc.Button1.PerformClick())
+        Assert.Equal("ファイルエラー|計算結果ファイルに書き込めません！", Ui.Said.Single())
+        Assert.Null(Ui.Open(Of RotFVCal3)())
     End Sub
 End Class
