@@ -26,7 +26,8 @@ Public Class RotFVDraw
 
     Private DrawRatio As Single
     ''' <summary>
-    ''' Xm0, Ym0 are the middle-button press point, and Xm1, Ym1 the last point a pan was drawn at.
+    ''' Xm0, Ym0 are the middle-button press point, and Xm1, Ym1 the last point a pan was drawn at,
+    ''' the press point until the first.
     ''' </summary>
     Private Xm0 As Single
     Private Ym0 As Single
@@ -120,6 +121,7 @@ Public Class RotFVDraw
         y0 = 0.0F : x0 = 0.0F
         XYCalc(x0, y0)
         gr.DrawLine(dotPen, Xlower - 10, y0, Xupper + 10, y0)
+        dotPen.Dispose()
 
     End Sub
 
@@ -376,6 +378,7 @@ Public Class RotFVDraw
         KE1Store(Nstore) = KE1 : KE2Store(Nstore) = KE2
         KdispEStore(Nstore) = KdispENum : KdispPStore(Nstore) = KdispPNum : KdispMStore(Nstore) = KdispMNum
         KmouseEStore(Nstore) = KmouseElem : KsizeStore(Nstore) = KnumSize : KdispBStore(Nstore) = KdispBound
+        fnt.Dispose() : fntb.Dispose() : fntt.Dispose() : br0.Dispose() : br1.Dispose() : br2.Dispose() : br3.Dispose()
         Application.DoEvents()
 
     End Sub
@@ -697,6 +700,7 @@ Public Class RotFVDraw
         DrawAreaSet() 'クライアント描画領域の設定
 
         '''描画領域の設定-->描画処理-->PictureBox1へ--> form上に表示
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         InitDrawExe()
     End Sub
@@ -714,14 +718,17 @@ Public Class RotFVDraw
                 If e.X > 0 And e.Y > 0 Then
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                         Xmb = e.X : Ymb = e.Y
-                        Xmouse(1) = Xmb : Ymouse(1) = Ymb
+                        ' Slot 0 keeps the press point for the whole drag, and a click alone
+                        ' gives an empty rectangle.
+                        Xmouse(0) = Xmb : Ymouse(0) = Ymb
+                        Xmouse(1) = Xmb : Ymouse(1) = Ymb : Xmouse(2) = Xmb : Ymouse(2) = Ymb
                         KmouseDrag = 1
                     End If
                 End If
             Case MouseButtons.Middle
                 If e.X > 0 And e.Y > 0 Then
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
-                        Xm0 = e.X : Ym0 = e.Y
+                        Xm0 = e.X : Ym0 = e.Y : Xm1 = e.X : Ym1 = e.Y
                     End If
                 End If
             Case MouseButtons.Right
@@ -760,6 +767,7 @@ Public Class RotFVDraw
                         ' again removes it before the new one appears.
                         If KmouseDrag > 1 Then DrawFocusRect2() : KmouseDrag = 1
                         Xmb = e.X : Ymb = e.Y
+                        Xmouse(1) = Xmouse(0) : Ymouse(1) = Ymouse(0)
                         Xmouse(2) = Xmb : Ymouse(2) = Ymb
                         ' Keeps Xmouse(1) <= Xmouse(2) and Ymouse(1) <= Ymouse(2) for the release
                         ' handler.
@@ -863,6 +871,7 @@ Public Class RotFVDraw
             If Kdraw = 0 Then
                 ReDrawExe() 'PicImateを変化させない
             Else : Nstore += 1 : KmouseDrag = 0 : InitFlag = 0
+                PicImage.Dispose()
                 PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                 InitDrawExe()
             End If
@@ -904,6 +913,7 @@ Public Class RotFVDraw
         ' Prints at a fixed 600 x 450 in page units whatever the window size. It uses the stored
         ' bitmap, without wheel zoom or pan.
         gr.DrawImage(PictureBox1.Image, 20, 40, 600, 450)
+        fnt.Dispose() : br0.Dispose()
 
     End Sub
 
@@ -986,6 +996,7 @@ Public Class RotFVDraw
             If Me.Height < 595 Then Me.Height = 595
             PictureBox1.Size = New Size(ClientSize.Width - 168, ClientSize.Height - 104)
             InitFlag = 0
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
             gr = Graphics.FromImage(PictureBox1.Image)

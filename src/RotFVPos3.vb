@@ -165,6 +165,7 @@ Public Class RotFVPos3
         ' The draw limits and the bitmap follow the new picture box size. Both must come after the
         ' resize and before drawing.
         DrawAreaSet()
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         InitDrawExe()
     End Sub
@@ -200,63 +201,66 @@ Public Class RotFVPos3
 
         TS = New System.IO.StreamReader(fxx)
         TS2 = New System.IO.StreamWriter(fyy)
-        fdata = "対象の応力ファイル"
-        TS2.WriteLine(fdata)
-        fdata = "要素No.、節点No.、応力"
-        TS2.WriteLine(fdata)
+        Try
+            fdata = "対象の応力ファイル"
+            TS2.WriteLine(fdata)
+            fdata = "要素No.、節点No.、応力"
+            TS2.WriteLine(fdata)
 
-        ' Scans for the block of mesh KmeshDisp. If the file ends first, ReadLine returns Nothing
-        ' and Split throws.
-        Do
-            fdata = TS.ReadLine()
-            jarr = fdata.Split(","c)
-        Loop While jarr(0) <> "回転数のメッシュ番号" OrElse CInt(jarr(1)) <> KmeshDisp
-        Do
-            fdata = TS.ReadLine()
-        Loop While fdata <> "＊＊ 最大変位時の出力 ＊＊"
-        ' The layout after the marker is fixed: 4 lines, one line per node, 3 lines, then two
-        ' stress lines per element. Any change to the result file format must change these counts.
-        fdata = TS.ReadLine()
-        fdata = TS.ReadLine()
-        fdata = TS.ReadLine()
-        fdata = TS.ReadLine()
-        For ip = 1 To Npoint
-            fdata = TS.ReadLine()
-        Next ip
-        fdata = TS.ReadLine()
-        fdata = TS.ReadLine()
-        fdata = TS.ReadLine()
-
-        For iel = 1 To Nelem
-            For k1 = 1 To 2
+            ' Scans for the block of mesh KmeshDisp. If the file ends first, ReadLine returns Nothing
+            ' and Split throws.
+            Do
                 fdata = TS.ReadLine()
                 jarr = fdata.Split(","c)
-                k2 = CInt(jarr(0))
-                ip = CInt(jarr(1))
-                ' The fields after element and node number are eight values. Kvalue 1 to 4 picks
-                ' the fifth to the eighth, e.g. Kvalue 3 takes Sig(7) = jarr(8). Any other Kvalue
-                ' leaves sx1 at its previous value.
-                For kk = 1 To 8
-                    Sig(kk) = CSng(jarr(kk + 1))
-                Next kk
-                Select Case Kvalue
-                    Case 1
-                        sx1 = Sig(5)
-                    Case 2
-                        sx1 = Sig(6)
-                    Case 3
-                        sx1 = Sig(7)
-                    Case 4
-                        sx1 = Sig(8)
-                End Select
-                ' Str adds a leading space for values that are not negative. CInt and CSng accept
-                ' it when the file is read back.
-                fdata = Str(k2) + ",  " + Str(ip) + ",  " + Str(sx1)
-                TS2.WriteLine(fdata)
-            Next k1
-        Next iel
-        TS.Close()
-        TS2.Close()
+            Loop While jarr(0) <> "回転数のメッシュ番号" OrElse CInt(jarr(1)) <> KmeshDisp
+            Do
+                fdata = TS.ReadLine()
+            Loop While fdata <> "＊＊ 最大変位時の出力 ＊＊" And fdata IsNot Nothing
+            ' The layout after the marker is fixed: 4 lines, one line per node, 3 lines, then two
+            ' stress lines per element. Any change to the result file format must change these counts.
+            fdata = TS.ReadLine()
+            fdata = TS.ReadLine()
+            fdata = TS.ReadLine()
+            fdata = TS.ReadLine()
+            For ip = 1 To Npoint
+                fdata = TS.ReadLine()
+            Next ip
+            fdata = TS.ReadLine()
+            fdata = TS.ReadLine()
+            fdata = TS.ReadLine()
+
+            For iel = 1 To Nelem
+                For k1 = 1 To 2
+                    fdata = TS.ReadLine()
+                    jarr = fdata.Split(","c)
+                    k2 = CInt(jarr(0))
+                    ip = CInt(jarr(1))
+                    ' The fields after element and node number are eight values. Kvalue 1 to 4 picks
+                    ' the fifth to the eighth, e.g. Kvalue 3 takes Sig(7) = jarr(8). Any other Kvalue
+                    ' leaves sx1 at its previous value.
+                    For kk = 1 To 8
+                        Sig(kk) = CSng(jarr(kk + 1))
+                    Next kk
+                    Select Case Kvalue
+                        Case 1
+                            sx1 = Sig(5)
+                        Case 2
+                            sx1 = Sig(6)
+                        Case 3
+                            sx1 = Sig(7)
+                        Case 4
+                            sx1 = Sig(8)
+                    End Select
+                    ' Str adds a leading space for values that are not negative. CInt and CSng accept
+                    ' it when the file is read back.
+                    fdata = Str(k2) + ",  " + Str(ip) + ",  " + Str(sx1)
+                    TS2.WriteLine(fdata)
+                Next k1
+            Next iel
+        Finally
+            TS.Close()
+            TS2.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -272,34 +276,37 @@ Public Class RotFVPos3
         Dim TS As IO.StreamReader
 
         TS = New System.IO.StreamReader(fxx)
-        ' Skips the two header lines written by CfileInput1U.
-        fdata = TS.ReadLine()
+        Try
+            ' Skips the two header lines written by CfileInput1U.
+            fdata = TS.ReadLine()
 
-        fdata = TS.ReadLine()
-        ' The element number comes from the loop, not the file. The rows must therefore be in
-        ' element order 1 to Nelem, two per element.
-        For iel = 1 To Nelem
-            For k1 = 1 To 2
-                fdata = TS.ReadLine()
-                jarr = fdata.Split(","c)
-                k2 = CInt(jarr(0))
-                ipwk = CInt(jarr(1))
-                sx1 = CSng(jarr(2))
-                If KdrawElem(iel) > 0 Then
-                    ' kel marks the first value seen for a node, so a negative first stress is
-                    ' still stored. Later values replace it only when larger.
-                    If kel(ipwk) = 0 Then
-                        Tu(ipwk) = sx1
-                        Kelem(ipwk) = iel
-                        kel(ipwk) = 1
-                    ElseIf sx1 > Tu(ipwk) Then
-                        Tu(ipwk) = sx1
-                        Kelem(ipwk) = iel
+            fdata = TS.ReadLine()
+            ' The element number comes from the loop, not the file. The rows must therefore be in
+            ' element order 1 to Nelem, two per element.
+            For iel = 1 To Nelem
+                For k1 = 1 To 2
+                    fdata = TS.ReadLine()
+                    jarr = fdata.Split(","c)
+                    k2 = CInt(jarr(0))
+                    ipwk = CInt(jarr(1))
+                    sx1 = CSng(jarr(2))
+                    If KdrawElem(iel) > 0 Then
+                        ' kel marks the first value seen for a node, so a negative first stress is
+                        ' still stored. Later values replace it only when larger.
+                        If kel(ipwk) = 0 Then
+                            Tu(ipwk) = sx1
+                            Kelem(ipwk) = iel
+                            kel(ipwk) = 1
+                        ElseIf sx1 > Tu(ipwk) Then
+                            Tu(ipwk) = sx1
+                            Kelem(ipwk) = iel
+                        End If
                     End If
-                End If
-            Next k1
-        Next iel
-        TS.Close()
+                Next k1
+            Next iel
+        Finally
+            TS.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -474,6 +481,7 @@ Public Class RotFVPos3
                 End If
             Next k1
         End If
+        pen.Dispose() : pen2.Dispose() : Fnt.Dispose() : Blu.Dispose() : Blus.Dispose()
     End Sub
 
     ''' <summary>
@@ -746,6 +754,7 @@ Public Class RotFVPos3
                 End If
             End If
         Next
+        font2.Dispose() : font3.Dispose() : pen2.Dispose()
     End Sub
 
     Private Sub ParamDisp()
@@ -870,8 +879,14 @@ Public Class RotFVPos3
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                     Xmb = e.X
                     Ymb = e.Y
+                    ' Slot 0 keeps the press point for the whole drag, and a click alone gives an
+                    ' empty rectangle.
+                    Xmouse(0) = Xmb
+                    Ymouse(0) = Ymb
                     Xmouse(1) = Xmb
                     Ymouse(1) = Ymb
+                    Xmouse(2) = Xmb
+                    Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             End If
@@ -879,6 +894,8 @@ Public Class RotFVPos3
             If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                 Xm0 = e.X
                 Ym0 = e.Y
+                Xm1 = e.X
+                Ym1 = e.Y
             End If
         End If
     End Sub
@@ -913,6 +930,8 @@ Public Class RotFVPos3
                     End If
                     Xmb = e.X
                     Ymb = e.Y
+                    Xmouse(1) = Xmouse(0)
+                    Ymouse(1) = Ymouse(0)
                     Xmouse(2) = Xmb
                     Ymouse(2) = Ymb
                     ' Keeps the corners ordered so that Xmouse(1) ≤ Xmouse(2) and Ymouse(1) ≤
@@ -1079,6 +1098,7 @@ Public Class RotFVPos3
                     KmouseDrag = 1
                     InitFlag = 0
                     KparamChange = 1
+                    PicImage.Dispose()
                     PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                     InitDrawExe()
                 End If
@@ -1139,6 +1159,7 @@ Public Class RotFVPos3
         gr.DrawString(ton, font10, blackBrush, 20, 100)
 
         gr.DrawImage(PictureBox1.Image, 20, 120, 600, 450)
+        font20.Dispose() : font10.Dispose() : blackBrush.Dispose()
     End Sub
 
     Private Sub RotFVPos3_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
@@ -1159,8 +1180,6 @@ Public Class RotFVPos3
         ReDim Kelem(Npoint)
         ReDim Tu(Npoint)
         Fy2 = DirOpen + "\RotFV3Pos3.tmp"
-        ' The work file is written here and read back by CfileInput2U after CfileDispU.
-        CfileInput1U(Fy, Fy2)
         If Kscreen = 0 Then
             Me.DesktopBounds = Screen.PrimaryScreen.WorkingArea
             PictureBox1.Size = New Size(Me.ClientSize.Width - 176, Me.ClientSize.Height - 160)
@@ -1171,6 +1190,8 @@ Public Class RotFVPos3
 
         kerror = 0
         Try
+            ' The work file is written here and read back by CfileInput2U after CfileDispU.
+            CfileInput1U(Fy, Fy2)
             CfileDispU(Fy)
         Catch ex As Exception
             kerror = -1
@@ -1178,6 +1199,7 @@ Public Class RotFVPos3
         If kerror < 0 Then
             MsgBox("結果ファイルの読み込みでエラーになりました！", vbOKOnly, "データエラー")
             Me.Close()
+            Exit Sub
         End If
         CfileInput2U(Fy2)
         Label1.Text = Title
@@ -1217,6 +1239,7 @@ Public Class RotFVPos3
             KparamChange = 1
             ' KindRot 1 keeps the resize out of the history, and InitFlag 2 reuses the 3D model.
             KindRot = 1
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
             Dim gr As Graphics = Graphics.FromImage(PictureBox1.Image)

@@ -35,6 +35,7 @@ Public Class RotFVPos5
             '
             FR.Close()
         Catch ex As Exception
+            If FR IsNot Nothing Then FR.Close()
             ik = -1   'Data Error
             MsgBox("計算結果ファイルのデータが不適合です！", MsgBoxStyle.OkOnly, "データエラー")
         End Try
@@ -50,10 +51,14 @@ Public Class RotFVPos5
         FR = New System.IO.StreamReader(Fy)
         n1 = 5
         n2 = 8
-        ' The file must contain this heading line, because reading continues until it is found.
+        ' Reading continues until this heading line. A file without it leaves Res empty.
         Do
             LData = FR.ReadLine()
-        Loop Until LData = "＜各回転数最大変位時の集計＞"
+        Loop Until LData = "＜各回転数最大変位時の集計＞" Or LData Is Nothing
+        If LData Is Nothing Then
+            FR.Close()
+            Exit Sub
+        End If
         '
         LData = FR.ReadLine()
         ' For stress, the first n1 lines after the heading are skipped and the next 1 + n2 lines
@@ -83,8 +88,9 @@ Public Class RotFVPos5
         Dim ik As Integer
         '
         KmeshDisp = Val(TextBox1.Text)
-        ' Steps above MeshRev are capped at MeshRev instead of being rejected.
+        ' Steps above MeshRev are capped at MeshRev, and below 0 at 0, instead of being rejected.
         If KmeshDisp > MeshRev Then KmeshDisp = MeshRev
+        If KmeshDisp < 0 Then KmeshDisp = 0
         If MeshRev = 0 Then
             RevDisp = RevMin
         Else
@@ -139,7 +145,11 @@ Public Class RotFVPos5
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' The summary is read from the file only on the first click and reused afterwards.
         If Res = "" Then ResMaxDataU()
-        MsgBox(Res, MsgBoxStyle.OkOnly, "最大値データ")
+        If Res = "" Then
+            MsgBox("結果ファイルに対象データがありません！", MsgBoxStyle.OkOnly, "データエラー")
+        Else
+            MsgBox(Res, MsgBoxStyle.OkOnly, "最大値データ")
+        End If
 
     End Sub
 

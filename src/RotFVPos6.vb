@@ -209,6 +209,7 @@ Public Class RotFVPos6
                 End If
             Next k
         End If
+        numff1.Dispose() : numff2.Dispose() : p1.Dispose()
 
     End Sub
     ''' <summary>
@@ -522,6 +523,7 @@ Public Class RotFVPos6
         Yscbuf = Ysc + 1.0F
         gr.DrawString(linebuf, NumFont, Brushes.White, Xscbuf, Yscbuf)
         gr.DrawString(linebuf, NumFont, Brushes.Purple, Xsc, Ysc)
+        GridPen.Dispose() : NumFont.Dispose()
 
     End Sub
     Private Sub ParamDisp()
@@ -589,6 +591,7 @@ Public Class RotFVPos6
 
             End If
         Next k
+        ElemPen.Dispose()
     End Sub
     ''' <summary>
     ''' Redraws the bitmap at the current state and shows it with the current zoom and pan, which
@@ -810,6 +813,7 @@ Public Class RotFVPos6
         Call DrawAreaSet()
         ' The bitmap must match the new box size; DrawAreaSet above takes its margins from the
         ' same size.
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         Call InitDrawExe()
 
@@ -850,8 +854,14 @@ Public Class RotFVPos6
                         If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                             Xmb = e.X
                             Ymb = e.Y
+                            ' Slot 0 keeps the press point for the whole drag, and a click alone
+                            ' gives an empty rectangle.
+                            Xmouse(0) = Xmb
+                            Ymouse(0) = Ymb
                             Xmouse(1) = Xmb
                             Ymouse(1) = Ymb
+                            Xmouse(2) = Xmb
+                            Ymouse(2) = Ymb
                             KmouseDrag = 1
                         End If
                     End If
@@ -861,6 +871,8 @@ Public Class RotFVPos6
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                         Xm0 = e.X
                         Ym0 = e.Y
+                        Xm1 = e.X
+                        Ym1 = e.Y
                     End If
                 End If
             Case Windows.Forms.MouseButtons.Right
@@ -920,6 +932,8 @@ Public Class RotFVPos6
                             End If
                             Xmb = e.X
                             Ymb = e.Y
+                            Xmouse(1) = Xmouse(0)
+                            Ymouse(1) = Ymouse(0)
                             Xmouse(2) = Xmb
                             Ymouse(2) = Ymb
                             ' The corners are kept ordered so the frame width and height are never
@@ -1120,6 +1134,7 @@ Public Class RotFVPos6
                     KmouseDrag = 1
                     InitFlag = 0
                     KparamChange = 1
+                    PicImage.Dispose()
                     PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                     Call InitDrawExe()
                 End If
@@ -1192,6 +1207,7 @@ Public Class RotFVPos6
         ' Prints the bitmap as drawn, without screen zoom or pan, stretched to 600 x 450 page
         ' units whatever its size.
         gr.DrawImage(PictureBox1.Image, 20, 120, 600, 450)
+        g1.Dispose() : g2.Dispose() : myBrush.Dispose()
     End Sub
 
     Private Sub RadioButton3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -1253,6 +1269,7 @@ Public Class RotFVPos6
         If ierr < 0 Then
             MsgBox("結果ファイルの読み込みでエラーになりました！", MsgBoxStyle.OkOnly, "データエラー")
             Me.Close()
+            Exit Sub
         End If
         ' The factors carry over from an earlier opening, so defaults apply only when none are
         ' set.
@@ -1303,6 +1320,7 @@ Public Class RotFVPos6
             ' KindRot 1 keeps the resize out of the history. Zoom and pan reset because the bitmap
             ' is new.
             KindRot = 1
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
             PictureBox1.Image = PicImage

@@ -15,48 +15,51 @@ Public Class RotFVPos7
         Dim i, k, n, m As Integer
         Dim sr As New System.IO.StreamReader(Fy)
 
-        res = "回転数"
-        For k = 1 To NPgraph
-            If KindGraph = 1 Then
-                res = res & "," & Choose(KvalueG, "Ry", "Rz", "θy", "θz")
-            Else
-                res = res & "," & Choose(KvalueG, "τy", "τz", "σby", "σbz")
-            End If
-            res = res & " 節点" & Str(KPgraph(k))
-        Next k
-        Do
-            bufa = sr.ReadLine()
-            If bufa = "＜各回転数最大変位時の集計＞" Then Exit Do
-            buf = bufa.Split(","c)
-            If buf(0) = "回転数" Then
-                row = Trim(buf(1))
-            ElseIf (buf(0) = "＜変位関係＞" And KindGraph = 1) Or (buf(0) = "＜力・応力等＞" And KindGraph = 2) Then
+        Try
+            res = "回転数"
+            For k = 1 To NPgraph
+                If KindGraph = 1 Then
+                    res = res & "," & Choose(KvalueG, "Ry", "Rz", "θy", "θz")
+                Else
+                    res = res & "," & Choose(KvalueG, "τy", "τz", "σby", "σbz")
+                End If
+                res = res & " 節点" & Str(KPgraph(k))
+            Next k
+            Do
                 bufa = sr.ReadLine()
-                m = Npoint
-                If KindGraph = 2 Then m = 2 * Nelem
-                For i = 1 To Npoint
-                    vtxt(i) = ""
-                Next i
-                ' Displacement rows are node, then amplitude and angle per component; stress rows
-                ' are element, node, four forces, then the four stresses.
-                For i = 1 To m
-                    buf = sr.ReadLine().Split(","c)
-                    If KindGraph = 1 Then
-                        vtxt(i) = Trim(buf(2 * KvalueG - 1))
-                    Else
-                        n = CInt(buf(1))
-                        If vtxt(n) = "" OrElse CSng(buf(5 + KvalueG)) > vmax(n) Then
-                            vmax(n) = CSng(buf(5 + KvalueG)) : vtxt(n) = Trim(buf(5 + KvalueG))
+                If bufa = "＜各回転数最大変位時の集計＞" Then Exit Do
+                buf = bufa.Split(","c)
+                If buf(0) = "回転数" Then
+                    row = Trim(buf(1))
+                ElseIf (buf(0) = "＜変位関係＞" And KindGraph = 1) Or (buf(0) = "＜力・応力等＞" And KindGraph = 2) Then
+                    bufa = sr.ReadLine()
+                    m = Npoint
+                    If KindGraph = 2 Then m = 2 * Nelem
+                    For i = 1 To Npoint
+                        vtxt(i) = ""
+                    Next i
+                    ' Displacement rows are node, then amplitude and angle per component; stress rows
+                    ' are element, node, four forces, then the four stresses.
+                    For i = 1 To m
+                        buf = sr.ReadLine().Split(","c)
+                        If KindGraph = 1 Then
+                            vtxt(i) = Trim(buf(2 * KvalueG - 1))
+                        Else
+                            n = CInt(buf(1))
+                            If vtxt(n) = "" OrElse CSng(buf(5 + KvalueG)) > vmax(n) Then
+                                vmax(n) = CSng(buf(5 + KvalueG)) : vtxt(n) = Trim(buf(5 + KvalueG))
+                            End If
                         End If
-                    End If
-                Next i
-                For k = 1 To NPgraph
-                    row = row & "," & vtxt(KPgraph(k))
-                Next k
-                res = res & vbCrLf & row
-            End If
-        Loop
-        sr.Close()
+                    Next i
+                    For k = 1 To NPgraph
+                        row = row & "," & vtxt(KPgraph(k))
+                    Next k
+                    res = res & vbCrLf & row
+                End If
+            Loop
+        Finally
+            sr.Close()
+        End Try
     End Sub
 
     ''' <summary>

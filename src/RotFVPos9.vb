@@ -41,33 +41,35 @@ Public Class RotFVPos9
         Dim fr As IO.StreamReader
 
         fr = New IO.StreamReader(fxx)
-        Do
+        Try
+            Do
+                Instruct = fr.ReadLine
+                Dmesg = Instruct.Split(","c)
+            Loop Until Dmesg(0) = "回転数のメッシュ番号" AndAlso CInt(Dmesg(1)) = KmeshDisp
+            Do
+                Instruct = fr.ReadLine
+            Loop Until Instruct = "＜変位関係＞" Or Instruct Is Nothing
+            Instruct = fr.ReadLine
+            For i = 1 To Npoint
+                Instruct = fr.ReadLine
+                Dmesg = Instruct.Split(","c)
+                RPy(i) = CSng(Dmesg(1))
+                Alpy(i) = CSng(Dmesg(2))
+                RPz(i) = CSng(Dmesg(3))
+                Alpz(i) = CSng(Dmesg(4))
+            Next i
+
+            ' Three lines are skipped and Rmax is column 2 of the fourth line, so the file layout
+            ' after the node rows must stay fixed.
+            Instruct = fr.ReadLine
+            Instruct = fr.ReadLine
+            Instruct = fr.ReadLine
             Instruct = fr.ReadLine
             Dmesg = Instruct.Split(","c)
-        Loop Until Dmesg(0) = "回転数のメッシュ番号" AndAlso CInt(Dmesg(1)) = KmeshDisp
-        Do
-            Instruct = fr.ReadLine
-        Loop Until Instruct = "＜変位関係＞"
-        Instruct = fr.ReadLine
-        For i = 1 To Npoint
-            Instruct = fr.ReadLine
-            Dmesg = Instruct.Split(","c)
-            RPy(i) = CSng(Dmesg(1))
-            Alpy(i) = CSng(Dmesg(2))
-            RPz(i) = CSng(Dmesg(3))
-            Alpz(i) = CSng(Dmesg(4))
-        Next i
-
-        ' Three lines are skipped and Rmax is column 2 of the fourth line, so the file layout
-        ' after the node rows must stay fixed.
-        Instruct = fr.ReadLine
-        Instruct = fr.ReadLine
-        Instruct = fr.ReadLine
-        Instruct = fr.ReadLine
-        Dmesg = Instruct.Split(","c)
-        Rmax = CSng(Dmesg(2))
-
-        fr.Close()
+            Rmax = CSng(Dmesg(2))
+        Finally
+            fr.Close()
+        End Try
 
     End Sub
     ''' <summary>
@@ -85,31 +87,33 @@ Public Class RotFVPos9
         fr = New IO.StreamReader(fxx)
         Dim disp As Single
 
-        dmax = 0
-        For j = 0 To MeshRev
-            Do
+        Try
+            dmax = 0
+            For j = 0 To MeshRev
+                Do
+                    Instruct = fr.ReadLine
+                    Dmesg = Instruct.Split(","c)
+                Loop Until Dmesg(0) = "回転数のメッシュ番号"
+                Do
+                    Instruct = fr.ReadLine
+                Loop Until Instruct = "＊＊ 最大変位時の出力 ＊＊" Or Instruct Is Nothing
+                ' The four lines after the maximum-displacement marker are headers, not data.
                 Instruct = fr.ReadLine
-                Dmesg = Instruct.Split(","c)
-            Loop Until Dmesg(0) = "回転数のメッシュ番号"
-            Do
                 Instruct = fr.ReadLine
-            Loop Until Instruct = "＊＊ 最大変位時の出力 ＊＊"
-            ' The four lines after the maximum-displacement marker are headers, not data.
-            Instruct = fr.ReadLine
-            Instruct = fr.ReadLine
-            Instruct = fr.ReadLine
-            Instruct = fr.ReadLine
-            For i = 1 To Npoint
                 Instruct = fr.ReadLine
-                Dmesg = Instruct.Split(","c)
-                For k = 1 To 2
-                    disp = Math.Abs(CSng(Dmesg(k)))
-                    If dmax < disp Then dmax = disp
-                Next k
-            Next i
-        Next j
-
-        fr.Close()
+                Instruct = fr.ReadLine
+                For i = 1 To Npoint
+                    Instruct = fr.ReadLine
+                    Dmesg = Instruct.Split(","c)
+                    For k = 1 To 2
+                        disp = Math.Abs(CSng(Dmesg(k)))
+                        If dmax < disp Then dmax = disp
+                    Next k
+                Next i
+            Next j
+        Finally
+            fr.Close()
+        End Try
 
     End Sub
     Private Sub Debug1(ByVal nx As Integer)
@@ -288,6 +292,7 @@ Public Class RotFVPos9
         ' パラメータ変数の初期化
         KparamChange = 0 : KindRot = 0 : ZRotate = 0 : XRotate = 0
         YRotate = 0
+        pen.Dispose()
         Application.DoEvents()
 
     End Sub
@@ -390,6 +395,7 @@ Public Class RotFVPos9
         ranks = ranks + "   角度No." + Str(Kstep)
         ranks = ranks + "    角度" + Str(AngleN)
         gr.DrawString(ranks, font1, brush1, 10.0F, 10.0F)
+        font1.Dispose() : brush1.Dispose() : pen.Dispose()
         Application.DoEvents()
 
     End Sub
@@ -645,6 +651,7 @@ Public Class RotFVPos9
         Dim kk, k, i, j As Integer
         Dim dd, dda, ddz, th, dw1, alphadw As Single
 
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         PictureBox1.Image = PicImage
         gr = Graphics.FromImage(PictureBox1.Image)
@@ -670,7 +677,7 @@ Public Class RotFVPos9
         Call CfileInput2U(Fy)
         InitFlag = 2
 
-        gr.Dispose()
+        gr.Dispose() : font1.Dispose() : brush1.Dispose()
 
         ' アニメーション開始
         dw1 = 3.141593 / 180 ' 度→ラディアン変換係数
@@ -705,6 +712,7 @@ Public Class RotFVPos9
             End If
 
             ' A new bitmap is made each frame so the picture box shows a fresh image.
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
             gr = Graphics.FromImage(PictureBox1.Image)
@@ -784,14 +792,14 @@ Public Class RotFVPos9
         ' ファイル名の設定
         fxx = ""
         Call FileName(Fm, fxx)
-        Fx = fxx + ".jpg"
+        fxx = fxx + ".jpg"
 
         ' KfileOK is set only by the FileOk handler, so a cancelled dialog leaves it 0 and Fx
         ' unchanged.
         KfileOK = 0
         SaveFileDialog1.Filter = "Jpegファイル(*.jpg)|*.jpg"
         SaveFileDialog1.FilterIndex = 2 ' デフォルトファイルの種類
-        SaveFileDialog1.FileName = Fx
+        SaveFileDialog1.FileName = fxx
         SaveFileDialog1.CreatePrompt = True
         SaveFileDialog1.OverwritePrompt = True
         SaveFileDialog1.ShowDialog()
@@ -834,6 +842,7 @@ Public Class RotFVPos9
 
         If Fx = "" Then
             MsgBox("保存ファイルが設定されていません！", , "保存ファイルエラー")
+            gr.Dispose() : bmp.Dispose()
             Exit Sub
         End If
 
@@ -874,7 +883,7 @@ Public Class RotFVPos9
             ' JPEGに出力
             Call SfileName(fbk, fxi, k, ix)
             ' Stops at the 10000th frame, when SfileName reports overflow.
-            If k < 0 Then Exit Sub
+            If k < 0 Then Exit For
             Fx = fxi
             bmp.Save(Fx, System.Drawing.Imaging.ImageFormat.Jpeg)
             ix = ix + 1
@@ -887,7 +896,7 @@ Public Class RotFVPos9
 
         MsgBox("スライドのファイル保存が終了しました！", , "動作終了")
 
-        gr.Dispose()
+        gr.Dispose() : bmp.Dispose()
 
     End Sub
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
@@ -916,6 +925,7 @@ Public Class RotFVPos9
         ' the old size is used.
         Call DrawAreaSet()
 
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
         Call InitDrawExe()
@@ -946,8 +956,14 @@ Public Class RotFVPos9
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                     Xmb = e.X
                     Ymb = e.Y
+                    ' Slot 0 keeps the press point for the whole drag, and a click alone gives an
+                    ' empty rectangle.
+                    Xmouse(0) = Xmb
+                    Ymouse(0) = Ymb
                     Xmouse(1) = Xmb
                     Ymouse(1) = Ymb
+                    Xmouse(2) = Xmb
+                    Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             End If
@@ -977,6 +993,8 @@ Public Class RotFVPos9
                         End If
                         Xmb = e.X
                         Ymb = e.Y
+                        Xmouse(1) = Xmouse(0)
+                        Ymouse(1) = Ymouse(0)
                         Xmouse(2) = Xmb
                         Ymouse(2) = Ymb
                         Dim dmesg As Integer
@@ -1139,6 +1157,7 @@ Public Class RotFVPos9
                     ' 作画の実行
                     InitFlag = 0
                     KparamChange = 1
+                    PicImage.Dispose()
                     PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                     Call InitDrawExe()
                 End If
@@ -1191,6 +1210,7 @@ Public Class RotFVPos9
         If k < 0 Then
             MsgBox("結果ファイルの読み込みでエラーになりました！", , "データエラー")
             Me.Close()
+            Exit Sub
         End If
 
         Call DispRateAnim(DispRatio, dispmax)
@@ -1231,6 +1251,7 @@ Public Class RotFVPos9
 
             InitFlag = 2 : KparamChange = 1
 
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
             PictureBox1.Image = PicImage

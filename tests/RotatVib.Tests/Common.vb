@@ -44,6 +44,27 @@ Public MustInherit Class ProgramTest
         Return Fy
     End Function
 
+    ''' <summary>
+    ''' A left drag up and to the left over two moves keeps its press point as a corner, and a
+    ''' middle press released where it was pressed, after a pan, leaves the pan as it was.
+    ''' </summary>
+    Protected Shared Sub AssertMouseKeepsItsPoints(ByVal view As Form, ByVal pic As PictureBox, Optional ByVal pan As Boolean = True)
+        Ui.Press(pic, MouseButtons.Left, 300, 200)
+        Ui.Press(pic, MouseButtons.Left, 250, 150, "OnMouseMove")
+        Ui.Press(pic, MouseButtons.Left, 200, 100, "OnMouseMove")
+        Assert.Equal({200.0F, 300.0F, 100.0F, 200.0F}, {Xmouse(1), Xmouse(2), Ymouse(1), Ymouse(2)})
+        Ui.Run(Sub() Ui.Press(pic, MouseButtons.Left, 200, 100, "OnMouseUp"), "No")
+        If Not pan Then Exit Sub
+        Dim xmove As Reflection.FieldInfo = view.GetType().GetField("Xmove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim before As Single = CSng(xmove.GetValue(view))
+        Ui.Press(pic, MouseButtons.Middle, 100, 100)
+        Ui.Press(pic, MouseButtons.Middle, 150, 100, "OnMouseMove")
+        Ui.Press(pic, MouseButtons.Middle, 150, 100, "OnMouseUp")
+        Ui.Press(pic, MouseButtons.Middle, 200, 200)
+        Ui.Press(pic, MouseButtons.Middle, 200, 200, "OnMouseUp")
+        Assert.Equal(before + 50, CSng(xmove.GetValue(view)))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.CloseAll()
         KdataChange = 0

@@ -36,6 +36,7 @@ Public Class DrawTests
         Assert.Equal(1.0F, XaxisMax, 3)
         ' The disc (D 0.3) sets the height of the drawing.
         Assert.Equal(0.15F, YaxisMax, 3)
+        AssertMouseKeepsItsPoints(draw, draw.PictureBox1)
     End Sub
 
     <Fact>

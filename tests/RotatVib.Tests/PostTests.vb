@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Threading.Tasks
 
 ''' <summary>後処理: RotFVPost → RotFVPos5 → the view of each job, on the computed example.</summary>
 Public Class PostTests
@@ -37,6 +38,7 @@ Public Class PostTests
         Dim view As RotFVPos6 = Ui.Open(Of RotFVPos6)()
         Assert.Equal(Rep.Rows(Fy, 1, "＜変位＞")(2)(1), Tdisp(3, 1), 0.0000000001)
         Assert.Equal(4.0F, RevDisp)
+        AssertMouseKeepsItsPoints(view, view.PictureBox1)
         AssertDrawnWithHelp(view.PictureBox1, view.Button10)
     End Sub
 
@@ -45,6 +47,7 @@ Public Class PostTests
         Post(Main.MenuStress, Sub(p) p.RadioButton2.Checked = True)
         Assert.Equal(2, Kvalue)
         Dim view As RotFVPos3 = Ui.Open(Of RotFVPos3)()
+        AssertMouseKeepsItsPoints(view, view.PictureBox1)
         AssertDrawnWithHelp(view.PictureBox1, view.Button9)
     End Sub
 
@@ -131,5 +134,33 @@ Public Class PostTests
         Ui.Run(Sub() Ui.Press(pic, MouseButtons.Left, pic.Width - 2, pic.Height - 2, "OnMouseUp"), "Yes")
         Assert.Equal("画像の拡大|選択領域を拡大しますか？", Ui.Said.Single())
         Assert.Equal(turned, Ymodel.Concat(Zmodel).ToArray())
+        AssertMouseKeepsItsPoints(view, pic, False)
+    End Sub
+
+    <Fact>
+    Public Sub ResultFileCutInsideAStepIsRefused()
+        Dim pos5 As RotFVPos5 = Post(Main.MenuPostKD)
+        ' As a calculation stopped in speed step 2 leaves it: no summary, step 2 without its rows.
+        Dim lines() As String = File.ReadAllLines(Fy)
+        File.WriteAllLines(Fy, lines.Take(Array.FindIndex(lines, Function(l) l.Replace(" ", "") = "回転数のメッシュ番号,2") + 3))
+        Dim summary As Reflection.MethodInfo = GetType(RotFVPos5).GetMethod("ResMaxDataU", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.True(Task.Run(Sub() summary.Invoke(pos5, Nothing)).Wait(5000))
+        Ui.Run(Sub() pos5.Button3.PerformClick())
+        Assert.Equal("データエラー|結果ファイルに対象データがありません！", Ui.Said.Single())
+        ' 応力図 at step 2 closes with its message.
+        Ui.Run(Sub() Main.MenuStress.PerformClick())
+        Ui.Run(Sub() Ui.Open(Of RotFVPost)().Button1.PerformClick())
+        pos5 = Ui.Open(Of RotFVPos5)()
+        pos5.TextBox1.Text = "2"
+        Ui.Run(Sub() pos5.Button1.PerformClick())
+        Assert.Equal("データエラー|結果ファイルの読み込みでエラーになりました！", Ui.Said.Single())
+        Assert.Null(Ui.Open(Of RotFVPos3)())
+    End Sub
+
+    <Fact>
+    Public Sub NoDisplacementIsDrawnAtScaleOne()
+        Dim ratio As Single = 0
+        Assert.True(Task.Run(Sub() AdjustRatio(ratio)).Wait(5000))
+        Assert.Equal(1.0F, ratio)
     End Sub
 End Class
