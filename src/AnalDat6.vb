@@ -75,7 +75,7 @@ Public Class AnalDat6
         Dim strData As String
         Dim strarr() As String
 
-        Dim i, j, k, n, m, mpropb As Integer
+        Dim i, j, k, mpropb As Integer
 
         'ファイルストリーム作成
         sr = New System.IO.StreamReader(fxx)

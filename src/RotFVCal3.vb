@@ -16,10 +16,10 @@ Public Class RotFVCal3
 
 	'計算実効用ローカル変数等
 	Private SwK As StreamWriter
-	Private Ndisp As Integer, OmegaTAll As Single
+	Private Ndisp As Integer
 	Private KDispMAll(4) As Integer, KDispMax(4) As Integer
 	Private KEfMAll(8) As Integer, KEfmax(8) As Integer, KPfMAll(8) As Integer, KPfmax(8) As Integer
-	Private Alp() As Single, Alpx() As Single, AlpMAll(4) As Single, AlpDispMax(4) As Single
+	Private Alp() As Single
 	Private DispMAll(4) As Single, DispMax(4) As Single
 	Private DiscProp(,) As Single
 	Private Ec(16, 16) As Single, EForce(8) As Single, Efb(8) As Single
@@ -31,7 +31,7 @@ Public Class RotFVCal3
 	'要素マトリックス作成
 	Private Sub CoeffMatrix(ByVal ie As Integer)
 		Dim ma, mb As Integer, ii As Integer, dd As Single
-		Dim kr As Single, yg As Single, no As Single, rk As Single
+		Dim kr As Single, yg As Single, no As Single
 		Dim ts As Single
 		Dim bb, hh, dx, dx2, dx3, pl, a3, a4, a1 As Single, te3 As Single
 		Dim ie1 As Single, ka As Single
@@ -42,7 +42,6 @@ Public Class RotFVCal3
 		ii = NumMat(ie)
 		yg = DataMat(ii, 1)
 		no = DataMat(ii, 2)
-		rk = DataMat(ii, 3)
 		bb = DataMat(ii, 4)
 		hh = DataMat(ii, 5)
 		' hh = 0 gives a solid section. Otherwise hh is subtracted from bb as a bore in the
@@ -428,7 +427,7 @@ Public Class RotFVCal3
 	End Sub
 	'変位アセンブリ
 	Private Sub DispAssyA()
-		Dim ie, mt, mv, mp, md, jr As Integer, pi, pp, qq, dd, ee, dx As Single
+		Dim ie, mp, md, jr As Integer, pi, pp, qq, dd, ee, dx As Single
 		Dim cos, sin As Single
 		pi = 1.5707965
 		' Turns each cosine/sine pair of Tf into an amplitude RP and an angle Alp in radians.
@@ -461,7 +460,7 @@ Public Class RotFVCal3
 	'最大変位点(節点は RP(mt+1;mt=4*(kk-1)) の検索 kdiv : 分割番号
 	Private Sub DispMaxCalc(ByVal kk As Integer, ByRef kdiv As Integer, _
 			ByRef rmax As Single)
-		Dim mt As Integer, ix As Integer, aj, ak, ee, ff, to1 As Single
+		Dim mt As Integer, ix As Integer, aj, ak, ee As Single
 		Dim r1, r2, al1, al2, w0, we, wa As Single
 		mt = 4 * (kk - 1)
 		' Only the first two amplitudes of node kk are combined; the last two are ignored
@@ -544,7 +543,7 @@ Public Class RotFVCal3
 	End Sub
 	'力・応力等の計算
 	Private Sub ForceCalc(ByVal revx As Single)
-		Dim cr0, crx, cr1, cr2, ent, st, st1, st2, st3 As String
+		Dim cr0, ent, st, st2, st3 As String
 		Dim k, ii, ij, ikod, mm, ik As Integer
 		Dim dx, sa, sg, gm, gp, ram, al, al1 As Single
 		Dim xx(8) As Single, jd, jr, j, i, mt, n, m As Integer
@@ -696,7 +695,7 @@ Public Class RotFVCal3
 		Nall = 8 * (Nelem + 1) : Ndisp = 4 * (Nelem + 1)
 		ReDim NPrefer(16)
 		ReDim Tk(Nall, 31), Tf(Nall), Tfb(Nall), TfSum(Ndisp), _
-				Alp(Ndisp), Alpx(Ndisp), RP(Ndisp), RPx(Ndisp)
+				Alp(Ndisp), RP(Ndisp), RPx(Ndisp)
 	End Sub
 	'計算結果ファイルｵｰﾌﾟﾝ
 	Private Sub ResFile1U()
@@ -723,9 +722,9 @@ Public Class RotFVCal3
 	'計算結果ファイルのセット
 	Private Sub ResFile3(ByVal iconv As Integer, ByVal nk As Integer, ByVal krev As Integer, _
 			ByVal eps As Single, ByVal revx As Single)
-		Dim yy, cr0 As String, mpt, md, nd, no, jd, kdiv, kr As Integer
-		Dim amax As Single, rr, ss, dl2b, aa, al, rmax, ralp, cs, sn, phi As Single
-		Dim mv, jr, nrx, ikp, mp As Integer
+		Dim yy, cr0 As String, md, nd, no, kdiv, kr As Integer
+		Dim aa, al, rmax, ralp, cs, sn, phi As Single
+		Dim mv, jr, nrx As Integer
 		cr0 = "-------------------------------------------------------"
 		yy = ""
 		SwK.WriteLine(cr0)
@@ -821,7 +820,7 @@ Public Class RotFVCal3
 	End Sub
 	'各回転数の Max 時の結果をまとめる
 	Private Sub ResFile4()
-		Dim yy, cr0, st, st1, st2, st3, gh As String, gk, no, jd, jr, mp As Integer
+		Dim yy, cr0, st, st2, st3 As String, jd, jr, mp As Integer
 		cr0 = "-------------------------------------------------------"
 		yy = "＜各回転数最大変位時の集計＞"
 		SwK.WriteLine(cr0) : SwK.WriteLine(cr0) : SwK.WriteLine(yy)
@@ -979,7 +978,7 @@ l0:				Next i
 	End Sub
 	Private Sub Solver2(ByVal mh As Integer, ByVal nx As Integer)
 		Dim i, j, kp, lk, ls As Integer
-		Dim obj, buf As Double, a0, a1 As String
+		Dim buf As Double, a0, a1 As String
 		Dim r1 As System.Drawing.Graphics = PictureBox2.CreateGraphics
 		Dim f0 As System.Drawing.Font = New System.Drawing.Font("ＭＳ ゴシック", 9)
 		Dim b1 As System.Drawing.Brush = New System.Drawing.SolidBrush(Color.Black)
@@ -1006,7 +1005,7 @@ l0:				Next i
 	End Sub
 	'バネ定数のセット
 	Private Sub SpringSet1()
-		Dim ii, jd, kp, mp As Integer
+		Dim ii, jd, mp As Integer
 		For ii = 1 To Nspring
 			mp = 8 * (KPspring(ii) - 1)
 			For jd = 1 To 2
@@ -1031,8 +1030,8 @@ l0:				Next i
 	End Sub
 	'転がり軸受に関する作成物理量設定
 	Private Sub WheelPrep()
-		Dim jw, kw, mw, kd As Integer, ml, ms, mi, mt, mr, mx As Single
-		Dim ro, um, dd, dc, cd, sw, sx, tw, dz, dw, tx, ux, wx, rm, tp As Single
+		Dim jw, mw, kd As Integer, ms, mi, mt, mr As Single
+		Dim ro, dd, dc, cd, sw, sx, tw, dz, dw, tx, ux, rm, tp As Single
 		ReDim WheelProp(Nwheel, 3)
 
 		For jw = 1 To Nwheel
@@ -1151,13 +1150,11 @@ l0:				Next i
 	End Sub
 	Private Sub RotFVCal3_Load(ByVal sender As System.Object, _
 		ByVal e As System.EventArgs) Handles MyBase.Load
-		Dim ent, ent2, sg, sg2, flnm As String, i, k, j, lf As Integer
-		Dim pp, qd, qq, de, ee, dd, dx As Single
-		Dim ipitx, kpitx, mp, mp0, krx, kdiv, ia, ia1, mf As Integer
+		Dim ent, sg, sg2 As String, i, k, j, lf As Integer
+		Dim ipitx, kpitx, mp, krx, ia As Integer
 		Dim mt, ie, jq, jf, jt, ip, nconv, nx, ierror, Nbd As Integer
 		Dim OmegaT, str3, sa, rt, dt, epsx As Single
-		Dim xs, xst(5), xbs, xbsm, dsx, ds, dsz, dsx1, dsz1, r0, dr, dri, drmax As _
-				Single
+		Dim dr, dri As Single
 		Dim gx As System.Drawing.Graphics = PictureBox1.CreateGraphics
 		Dim g0 As System.Drawing.Graphics = PictureBox2.CreateGraphics
 		Dim f0 As System.Drawing.Font = New System.Drawing.Font("ＭＳ ゴシック", 9)

@@ -68,7 +68,6 @@ Public Class RotFVDat2
         Dim i, j, k, m As Integer
         Dim Nrestb() As Integer
         Dim Jdirectb(,) As Integer
-        Dim Uinitb(,) As Single
         Dim counter As Integer = 0
         For i = 1 To Nbound
             k = i - 1
@@ -86,7 +85,6 @@ Public Class RotFVDat2
             ' first.
             ReDim Nrestb(Nbound)
             ReDim Jdirectb(Nbound, 2)
-            ReDim Uinitb(Nbound, 2)
             For i = 1 To Nbound
                 Nrestb(i) = Nrest(i)
                 For j = 1 To 2

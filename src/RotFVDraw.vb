@@ -70,7 +70,7 @@ Public Class RotFVDraw
     ''' </summary>
     Public Sub AxisCheck(k1 As Integer, k2 As Integer, ByRef xmin As Single, ByRef xmax As Single,
                          ByRef ymin As Single, ByRef ymax As Single)
-        Dim i As Integer, n As Integer, k As Integer, k0 As Integer
+        Dim i As Integer, k As Integer, k0 As Integer
         Dim x1 As Single, y1 As Single
 
         k0 = 0
@@ -209,8 +209,8 @@ Public Class RotFVDraw
 
         Dim meg1 As String, f2 As String
         Dim k1 As Integer, i As Integer, N As Integer, ka As Integer, k2 As Integer
-        Dim k3 As Integer, k As Integer, A As Single, A1 As Single
-        Dim x0 As Single, y0 As Single, x1 As Single, y1 As Single, xmin As Single, ymin As Single, xmax As Single, ymax As Single, wp As Single
+        Dim k3 As Integer, A As Single, A1 As Single
+        Dim x0 As Single, y0 As Single, x1 As Single, y1 As Single, xmin As Single, ymin As Single, xmax As Single, ymax As Single
         Dim kb(3) As Integer
 
         ' A pending KmouseDchange rebuilds the constrained-node marks. ReDim clears the old marks
@@ -412,10 +412,9 @@ Public Class RotFVDraw
 
         '' 検索対象ドラッグ矩形内の要素
 
-        Dim N As Integer, N2 As Integer, ka As Integer, rx As Single, A4 As Single, ra As Integer
+        Dim N As Integer, ka As Integer, rx As Single, A4 As Single, ra As Integer
         Dim kdrawE(Nelem) As Integer
 
-        Dim kq As Integer
 
         ra = 0
         k1 = 0 : k2 = 0
@@ -647,7 +646,7 @@ Public Class RotFVDraw
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         ''"前の描画" ボタン cbutton10
-        Dim N As Integer, N2 As Integer
+        Dim N2 As Integer
         If Nstore > 0 Then
             ' Steps back one slot and redraws. DrawExecute then writes the restored state into
             ' that same slot, so it becomes the top of the history. Nothing happens at slot 0.
@@ -708,7 +707,7 @@ Public Class RotFVDraw
     Private Sub PictureBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseDown
 
         Dim xz0 As Single, yz0 As Single, xz As Single, yz As Single
-        Dim xb As Single, yb As Single, kx As Integer
+        Dim kx As Integer
         '''マウス中ボタンの押下--> PicImage上の移動
 
         Select Case e.Button
@@ -888,7 +887,6 @@ Public Class RotFVDraw
         If e.Delta = 0 Then Exit Sub
 
         Dim wd As Integer, hg As Integer
-        Dim xz As Single, yz As Single
         Dim vx0 As Integer = e.X - Xmove : Dim vy0 As Integer = e.Y - Ymove
         Dim gr As Graphics = PictureBox1.CreateGraphics()
 

@@ -76,7 +76,6 @@ Public Class RotFVDraw2
             ' re-dimensioned, and copied back to grow its first dimension. ReDim alone clears the
             ' arrays, which is why the copy loops are needed.
             Dim Nrest_old(Nbound), Jdirect_old(Nbound, 2) As Integer
-            Dim Cspnb(Nbound, 2) As Single
             For i = 1 To Nbound
                 Nrest_old(i) = Nrest(i)
                 For m As Integer = 1 To 2

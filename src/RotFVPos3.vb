@@ -194,7 +194,6 @@ Public Class RotFVPos3
         Dim fdata As String
         Dim jarr() As String
         Dim iel, ip, k1, k2, kk As Integer
-        Dim kel(Npoint) As Integer
         Dim sx1 As Single, Sig(8) As Single
         Dim TS As IO.StreamReader
         Dim TS2 As IO.StreamWriter
@@ -270,9 +269,9 @@ Public Class RotFVPos3
     Private Sub CfileInput2U(ByVal fxx As String)
         Dim fdata As String
         Dim jarr() As String
-        Dim iel, ipwk, k1, k2, kk As Integer
+        Dim iel, ipwk, k1, k2 As Integer
         Dim kel(Npoint) As Integer
-        Dim sx1 As Single, Sig() As Single
+        Dim sx1 As Single
         Dim TS As IO.StreamReader
 
         TS = New System.IO.StreamReader(fxx)
@@ -531,8 +530,8 @@ Public Class RotFVPos3
     Private Sub DrawExecute(ByRef gr As Graphics)
         Dim ton As String = ""
         Dim fdata As String
-        Dim is1, j, ismlre, kk As Integer
-        Dim LXmodel, LYmodel, LXview, LYview, Rmax, smax, smin, Ratio As Single
+        Dim is1, ismlre, kk As Integer
+        Dim LXmodel, Rmax, smax, smin, Ratio As Single
         Dim dpi_x As Single = gr.DpiX
         Dim dpi_y As Single = gr.DpiY
         Dim Lsc As Single
@@ -696,9 +695,9 @@ Public Class RotFVPos3
     ''' Draws element lines in their material colour, with optional node and element numbers.
     ''' </summary>
     Private Sub InitialDraw(ByVal gr As Graphics)
-        Dim fdata, ch As String
-        Dim ie, j, i, if1, ifven As Integer
-        Dim xel, yel, xmid, ymid, Sbsa, x0, y0 As Single
+        Dim fdata As String
+        Dim ie, i, if1 As Integer
+        Dim xel, yel, xmid, ymid, x0, y0 As Single
         Dim xe(2), ye(2) As Single
         ' A Font needs a size above zero, so sizes below 1 fall back to 8.
         If KnumSize < 1 Then KnumSize = 8
@@ -800,7 +799,6 @@ Public Class RotFVPos3
     ''' Drawing through CreateGraphics is replaced when the control repaints.
     ''' </summary>
     Private Sub ReDrawExe()
-        Dim LXview, Rmax As Single
         Dim gr As Graphics = Graphics.FromImage(PictureBox1.Image)
         gr.Clear(Color.White)
         DrawExecute(gr)
@@ -1254,7 +1252,6 @@ Public Class RotFVPos3
     End Sub
 
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
-        Dim k As Integer
         ' A new displacement ratio goes through AxisSet and a full rebuild at the home rotation.
         DispRatio = Val(TextBox3.Text)
         AxisSet(DispRatio, Tdisp)  'shidou hensituuri

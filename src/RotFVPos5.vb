@@ -1,15 +1,6 @@
 Option Explicit On
 Public Class RotFVPos5
     Dim Res As String
-    Dim Avec1(2) As Single
-    Dim Avec2(2) As Single
-    Dim CInc As Single
-    Dim CRed As Single
-    Dim Dratio() As Single
-    Dim EpsX() As Single
-    Dim Tf1() As Single
-    Dim Tf2() As Single
-    Dim Xvar() As Single
     '
     Private Sub CfileInput1U(ByRef ik As Integer, ByVal fxx As String)
         Dim FR As System.IO.StreamReader

@@ -108,7 +108,7 @@ Public Class RotFVPos6
     ''' </summary>
     Private Sub DispDraw(ByRef gr As Graphics)
         Dim linebuf As String
-        Dim i, j, k, k53, k54, l As Integer
+        Dim j, k, l As Integer
         Dim a, b, rr As Single
         Dim Xsc(2), Ysc(2) As Single
         Dim Xscbuf, Yscbuf As Single
@@ -218,7 +218,7 @@ Public Class RotFVPos6
     ''' 4 give 5. The result is 0 when no element in the range is drawn.
     ''' </summary>
     Private Sub DispRange(ByVal k1 As Integer, ByVal k2 As Integer, ByRef deltamax As Single)
-        Dim i, j, k, l, ksign As Integer
+        Dim i, j, k, l As Integer
         Dim aa As Single
         deltamax = 0.0F
         For i = k1 To k2
@@ -252,10 +252,10 @@ Public Class RotFVPos6
         Yupper = CType(PictureBox1.Height - 40, Single)
     End Sub
     Private Sub DrawExecute(ByRef gr As Graphics)
-        Dim i, k, l, ksign, l1, j As Integer
+        Dim i, k, l, j As Integer
         Dim aa, bb, dpx, dpy, dmax As Single
         Dim xmin2, xmax2, ymin2, ymax2 As Single
-        Dim rlenmaxb, rlenmaxbb, rlenmodel2 As Single
+        Dim rlenmaxb, rlenmodel2 As Single
         Dim linebuf As String
 
         linebuf = ""
@@ -451,8 +451,8 @@ Public Class RotFVPos6
     End Sub
     Private Sub MousePointDisp(ByRef gr As Graphics)
         Dim linebuf As String
-        Dim i, k, j, j1, j2 As Integer
-        Dim a, b, rr, Dmax, displ As Single
+        Dim k, j, j1, j2 As Integer
+        Dim a, rr, Dmax, displ As Single
         Dim Xsc, Ysc As Single
         Dim Xscbuf, Yscbuf As Single
         Dim Disp As Single
@@ -558,7 +558,7 @@ Public Class RotFVPos6
     ''' LineWidth width replaces the 4 given in the constructor.
     ''' </summary>
     Private Sub PictDraw(ByRef gr As Graphics)
-        Dim i, j, k, l3 As Integer
+        Dim j, k, l3 As Integer
         Dim a, b As Single
         Dim Xsc(2), Ysc(2) As Single '2010/7/18 Wendous Vista対応 As integerだった
         Dim gb As System.Drawing.Color
@@ -786,7 +786,6 @@ Public Class RotFVPos6
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
-        Dim strng As String
 
         If Kscreen = 0 Then
             Kscreen = 1
@@ -904,7 +903,7 @@ Public Class RotFVPos6
 
     Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
         Dim i As Integer
-        Dim xt, yt, xtg, ytg As Single
+        Dim xtg, ytg As Single
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
 
@@ -973,7 +972,7 @@ Public Class RotFVPos6
                             Xm1 = e.X
                             Ym1 = e.Y
 
-                            Dim xe, ye, w, h As Integer
+                            Dim w, h As Integer
                             ' Preview only; Xmove and Ymove change on release.
                             xtg = Xmove + Xm1 - Xm0
                             ytg = Ymove + Ym1 - Ym0
@@ -995,7 +994,7 @@ Public Class RotFVPos6
     End Sub
 
     Private Sub PictureBox1_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
-        Dim krot, li, lj, mx, my, i, j As Integer
+        Dim krot, li, lj, mx, my As Integer
         Dim a, vrot, x1, x2, y1, y2, yc1, yc2 As Single
         Dim TW(4, 4) As Single
 
@@ -1154,7 +1153,7 @@ Public Class RotFVPos6
 
     Private Sub PictureBox1_MouseWheel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseWheel
         Dim i, j, w, h As Integer
-        Dim a, b, c As Single
+        Dim c As Single
 
         If e.Delta <> 0 Then
             ' Any upward turn zooms in by 10% and any downward turn zooms out by 10%, whatever the

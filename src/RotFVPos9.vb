@@ -24,7 +24,6 @@ Public Class RotFVPos9
     Dim Kstep As Integer ' 回転角度番号
     Dim DrawRatio, Rmax, TimeWait, Xmb, Ymb, Xmove, Ymove As Single
     Dim TransMatA(4, 4) As Single    ' 累計変換マトリクス
-    Dim Tu() As Single
 
     ''' <summary>
     ''' Reads one frame. It skips to the block whose mesh number equals KmeshDisp, then to the
@@ -159,7 +158,7 @@ Public Class RotFVPos9
     Private Sub DrawExecute(ByRef gr As Graphics)
         Dim e1, e2, i, j As Integer
         Dim xm(2), ym(2) As Single
-        Dim xsc, ysc, wx, wy, Lx, Ly, Rxy, xs, ys, dw, xc, xm0, ym0 As Single
+        Dim xsc, ysc, wx, wy, Lx, Rxy, ys, dw, xc As Single
         Dim KS As Color
         Dim pen As New Pen(Color.Black, 2)
         Dim dpix, dpiy As Single
@@ -302,21 +301,14 @@ Public Class RotFVPos9
     ''' Rlenmodel must already be set by an earlier DrawExecute with KparamChange &gt; 0.
     ''' </summary>
     Private Sub DrawExecute2(ByRef gr As Graphics, ByVal deltamax As Single)
-        Dim dmesg As String
         Dim e1, e2, j, i As Integer
         Dim xm(2), ym(2) As Single
-        Dim xsc, ysc, wx, wy, Rxy, xs, ys, dw, xc, Lx, xm0, ym0 As Single
+        Dim xsc, ysc, Rxy, ys, dw, xc, Lx As Single
         Dim ranks As String
         Dim font1 As New System.Drawing.Font("ＭＳ ゴシック", 9) 'システムのフォント
         Dim brush1 As System.Drawing.Brush 'フォントの描画に使うブラシ
         brush1 = New SolidBrush(Color.Black)
         Dim pen As New Pen(Color.Blue, 2)
-        Dim dpix, dpiy As Single
-
-        dpix = gr.DpiX
-        dpiy = gr.DpiY
-        wx = Xupper - Xlower
-        wy = Yupper - Ylower
 
         ' モデルの座標値
         For i = 1 To Npoint
@@ -519,7 +511,6 @@ Public Class RotFVPos9
         If knum = 0 Then
             fxb = fb + ".jpg"
         Else
-            Dim i As Integer
             Dim instr As String
             If knum < 10 Then
                 instr = "_000" + LTrim(Str(knum))
@@ -648,8 +639,8 @@ Public Class RotFVPos9
         Dim deltamax As Single
         Dim timekeep As DateTime
         Dim timess As DateTime
-        Dim kk, k, i, j As Integer
-        Dim dd, dda, ddz, th, dw1, alphadw As Single
+        Dim i, j As Integer
+        Dim dd, ddz, dw1, alphadw As Single
 
         PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
@@ -814,15 +805,11 @@ Public Class RotFVPos9
     Private Sub Button7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim bmp As Bitmap
         Dim gr As Graphics
-        Dim font1 As New System.Drawing.Font("ＭＳ ゴシック", 9)
-        Dim brush1 As System.Drawing.Brush
-        brush1 = New SolidBrush(Color.Green)
         Dim deltamax As Single
-        Dim timekeep As DateTime
         Dim ud As Integer
         Dim ix, k, i, j As Integer
-        Dim fbk, fbj, fxj, fbi, fxi As String
-        Dim dd, dda, ddz, th, dw1, alphadw As Single
+        Dim fbk, fxi As String
+        Dim dd, ddz, dw1, alphadw As Single
 
         ' 入力された数字を代入
         DOmegat = Val(TextBox7.Text)
@@ -834,7 +821,7 @@ Public Class RotFVPos9
         TimeWait = Val(TextBox3.Text)
 
         fbk = ""
-        fxi = "" : fxj = ""
+        fxi = ""
         ' Frames are drawn into this off-screen bitmap, not into the picture box.
         bmp = New Bitmap(PictureBox1.Width,
                                    PictureBox1.Height)
@@ -1023,10 +1010,10 @@ Public Class RotFVPos9
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, _
         ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
         Dim dmesg As Integer
-        Dim Lengh, wx, wy, kx1, ky1, kx2, ky2 As Single
+        Dim Lengh, kx1, ky1, kx2, ky2 As Single
         Dim TmatZ1(4, 4) As Single
-        Dim ik1, ik2, i, j, devx, devy, ikind, Ksure, Rx As Integer
-        Dim RotAngle, Zrot1, Xrot1, Yrot1, AngleSet1, AngleSet4 As Single
+        Dim ik1, ik2, j, devx, devy, ikind, Ksure As Integer
+        Dim RotAngle As Single
         Dim rotax As Single
         Dim KdrawElemsave() As Integer
 
@@ -1179,9 +1166,8 @@ Public Class RotFVPos9
         KeyShift = 0
     End Sub
     Private Sub RotFVPos9_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim i, j, k As Integer
+        Dim k As Integer
         Dim dispmax As Single
-        Dim infxy As String
 
         ReDim Xmouse(2), Ymouse(2)
 

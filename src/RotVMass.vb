@@ -177,8 +177,8 @@ Public Class RotVMass
         Dim mm As Single
         Dim Isum2 As Single
         Dim I1, I2, Isum, WT, Eps As Single
-        Dim Thick, Rout, Rin, Thick1, Thick2, ThickL As Single
-        Dim PLR1, PLR2 As Single
+        Dim Rout, Rin, Thick1, Thick2, ThickL As Single
+        Dim PLR1 As Single
         '*
         For KP = 1 To Nwheel
             ' *** 合計値の初期化 ***
@@ -187,7 +187,6 @@ Public Class RotVMass
             Eps = WheelData(KP, 3) * 0.0001
             ' *** データの取り出し ***
             PLR1 = WheelData(KP, 1)
-            PLR2 = WheelData(KP, 2)
             ' *** 外半径の決定 ***
             For LN = 1 To 5
                 ' N must be reset on every pass, or a section whose length test fails would add
@@ -210,7 +209,6 @@ Public Class RotVMass
                     ThickL = WheelData(KP, 4)
                     If ThickL > 0 Then
                         N = 1
-                        Thick = WheelData(KP, 6) - ThickL
                         Rout = WheelData(KP, 10)
                         Rin = WheelData(KP, 9)
                     End If
@@ -218,7 +216,6 @@ Public Class RotVMass
                     ThickL = WheelData(KP, 5)
                     If ThickL > 0 Then
                         N = 1
-                        Thick = WheelData(KP, 3) - WheelData(KP, 7)
                         Rout = WheelData(KP, 11)
                         Rin = WheelData(KP, 9)
                     End If
@@ -226,7 +223,6 @@ Public Class RotVMass
                     ThickL = WheelData(KP, 6)
                     If ThickL > 0 Then
                         N = 1
-                        Thick = 0
                         Rout = WheelData(KP, 8)
                         Rin = WheelData(KP, 12)
                     End If
@@ -234,7 +230,6 @@ Public Class RotVMass
                     ThickL = WheelData(KP, 7)
                     If ThickL > 0 Then
                         N = 1
-                        Thick = WheelData(KP, 3) - ThickL
                         Rout = WheelData(KP, 8)
                         Rin = WheelData(KP, 13)
                     End If
