@@ -86,13 +86,13 @@ Public Class AnalDat6
             ' On a wrong first or second field, the reader is closed and the sub throws with no
             ' counts or arrays changed, so the caller neither renames Fm nor lists the file.
             If (strarr(0) <> "プログラム名") Then
-                MsgBox("本ソフトのUTF-8データファイルとは違います！", 0 + 0, "データエラー")
+                MsgBox("本ソフトのUTF-8データファイルとは違います！", MsgBoxStyle.OkOnly, "データエラー")
                 sr.Close()
                 Throw New System.IO.InvalidDataException(strarr(0))
             End If
 
             If (strarr(1) <> "RotatVib") Then
-                MsgBox("データファイルが違います！", 0 + 0, "データエラー")
+                MsgBox("データファイルが違います！", MsgBoxStyle.OkOnly, "データエラー")
                 sr.Close()
                 Throw New System.IO.InvalidDataException(strarr(1))
             End If

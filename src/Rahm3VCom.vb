@@ -1323,11 +1323,9 @@ Next1:
     ''' </summary>
     Private Sub ErrorDisp(ByVal kind As Integer, ByVal num As Integer, ByRef abuf() As String)
         Dim buf As String, i As Integer
-        Dim nl As String
-        nl = Chr(13) + Chr(10)
         buf = ""
         For i = 1 To num
-            buf = buf & abuf(i) + nl
+            buf = buf & abuf(i) + vbCrLf
         Next
         If kind > 0 Then
             buf = buf + "データチェックを打切りました！！"

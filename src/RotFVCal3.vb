@@ -47,12 +47,12 @@ Public Class RotFVCal3
 		' hh = 0 gives a solid section. Otherwise hh is subtracted from bb as a bore in the
 		' area and the inertia, and ka depends on the ratio hh/bb.
 		If hh = 0 Then
-			ie1 = 0.7853982448577881 * bb * bb
-			it = 0.049087390303611755 * bb ^ 4
+			ie1 = Pai / 4.0 * bb * bb
+			it = Pai / 64.0 * bb ^ 4
 			ka = 0.85714287!
 		Else
-			ie1 = 0.7853982448577881 * (bb * bb - hh * hh)
-			it = 0.049087390303611755 * (bb ^ 4 - hh ^ 4)
+			ie1 = Pai / 4.0 * (bb * bb - hh * hh)
+			it = Pai / 64.0 * (bb ^ 4 - hh ^ 4)
 			' ts holds the bore ratio only here; it is reassigned to the shear term below.
 			ts = hh / bb
 			dd = 0.7666 - 0.3029 * (ts ^ 0.5)
@@ -110,13 +110,13 @@ Public Class RotFVCal3
 		bb = DataMat(ii, 4)
 		hh = DataMat(ii, 5)
 		If hh = 0 Then
-			ie1 = 0.7853982448577881 * bb * bb
-			it = 0.049087390303611755 * bb ^ 4
+			ie1 = Pai / 4.0 * bb * bb
+			it = Pai / 64.0 * bb ^ 4
 			iu = 0.125 * bb * bb * rk * ie1
 			ka = 0.85714287!
 		Else
-			ie1 = 0.7853982448577881 * (bb * bb - hh * hh)
-			it = 0.049087390303611755 * (bb ^ 4 - hh ^ 4)
+			ie1 = Pai / 4.0 * (bb * bb - hh * hh)
+			it = Pai / 64.0 * (bb ^ 4 - hh ^ 4)
 			iu = 0.125 * (bb * bb + hh * hh) * rk * ie1
 			ts = hh / bb
 			dd = 0.7666 - 0.3029 * (ts ^ 0.5)
@@ -155,7 +155,7 @@ Public Class RotFVCal3
 		'---------------------------------------
 		'  慣性マトリックスの計算・格納
 		'---------------------------------------
-		aa = 6.283185! * revx
+		aa = Dpai * revx
 		com1 = rk * ie1 * dx
 		pl = -aa * aa * com1 / 420!
 		a1 = 156! * pl : a3 = 22! * dx * pl : a4 = 54! * pl : te3 = 13! * dx * pl
@@ -217,7 +217,7 @@ Public Class RotFVCal3
 		r0 = 0.25 * (dv + dw)
 		If DataElem(ie, 1) <> 0 Then
 			r0 = r0 + DataElem(ie, 1)
-			xi = DataElem(ie, 2) * 3.141593! / 180!
+			xi = DataElem(ie, 2) * Pai / 180!
 		Else
 			xi = 0
 		End If
@@ -237,9 +237,9 @@ Public Class RotFVCal3
 		Tf(mb + 3) = Tf(mb + 3) + kk
 		Tf(mb + 4) = Tf(mb + 4) + rr
 		If DataElem(ie, 3) <> 0 Then
-			xi = DataElem(ie, 2) * 3.141593! / 180!
-			dd = DataElem(ie, 3) * 3.141593! / 180!
-			rx = DataElem(ie, 4) * 3.141593! / 180!
+			xi = DataElem(ie, 2) * Pai / 180!
+			dd = DataElem(ie, 3) * Pai / 180!
+			rx = DataElem(ie, 4) * Pai / 180!
 			dv = 0.5 * iu * dx * dd * aa * aa
 			rr = 0.5 * dv * Math.Cos(CDbl(xi + rx))
 			kk = 0.5 * dv * Math.Sin(CDbl(xi + rx))
@@ -258,7 +258,7 @@ Public Class RotFVCal3
 	'剛性マトリックスへの制振装置の設定
 	Private Sub DampSet(ByVal revx As Single)
 		Dim kr, ll, ik As Integer, dd, aa As Single
-		aa = 6.283185! * revx
+		aa = Dpai * revx
 		'  制振装置に関するマトリックス更新
 		For kr = 1 To Ndamp
 			ik = 8 * (KPdamp(kr) - 1)
@@ -321,8 +321,8 @@ Public Class RotFVCal3
 		ReDim DiscProp(Ndisc, 3)
 		For kd = 1 To Ndisc
 			cm = DiscData(kd, 2) : cd = DiscData(kd, 3) : sd = DiscData(kd, 4)
-			md = (0.7853982448577881 * cm * cm)
-			mp = (0.7853982448577881 * cd * cd)
+			md = (Pai / 4.0 * cm * cm)
+			mp = (Pai / 4.0 * cd * cd)
 			mi = md - mp
 			' rm is DiscData(kd,1) times the annular area between cm and cd times sd. tp and
 			' rp are built from this mass.
@@ -337,7 +337,7 @@ Public Class RotFVCal3
 		Dim kd, jd, id, mp, jp As Integer, aa As Single
 		Dim r0, r1, r2, x0, dd, dx As Single
 		Dim rr, rt, m0, h0, ro As Single
-		dd = 6.283185! * revx
+		dd = Dpai * revx
 		For kd = 1 To Ndisc
 			'    ｲﾅｰｼｬ-ﾏﾄﾘｯｸｽ-M1 & M2 の設定
 			m0 = DiscProp(kd, 1) : ro = DiscProp(kd, 2) : h0 = DiscProp(kd, 3)
@@ -379,7 +379,7 @@ Public Class RotFVCal3
 			' by the mean deflection only, at angle 0.
 			If DiscData(kd, 5) > 0 Then
 				r0 = r0 + DiscData(kd, 5)
-				aa = DiscData(kd, 6) * 3.141593! / 180!
+				aa = DiscData(kd, 6) * Pai / 180!
 			Else
 				aa = 0
 			End If
@@ -390,9 +390,9 @@ Public Class RotFVCal3
 			Tf(mp + 3) = Tf(mp + 3) + r2
 			Tf(mp + 4) = Tf(mp + 4) + r1
 			If DiscData(kd, 7) <> 0 Then
-				aa = DiscData(kd, 6) * 3.141593! / 180!
-				dx = DiscData(kd, 7) * 3.141593! / 180!
-				x0 = DiscData(kd, 8) * 3.141593! / 180!
+				aa = DiscData(kd, 6) * Pai / 180!
+				dx = DiscData(kd, 7) * Pai / 180!
+				x0 = DiscData(kd, 8) * Pai / 180!
 				rt = 0.5 * ro * dx * dd * dd
 				r1 = rt * Math.Cos(aa + x0)
 				r2 = rt * Math.Sin(aa + x0)
@@ -407,7 +407,7 @@ Public Class RotFVCal3
 	Private Sub DispAssy(ByVal b1 As Single, ByVal b2 As Single, _
 			ByRef r As Single, ByRef alpha As Single)
 		' Same amplitude and angle rule as DispAssyA, for a single pair.
-		Dim pi As Single = 1.5707965, aa, cos, sin As Single
+		Dim hpai As Single = Pai / 2, aa, cos, sin As Single
 		r = Math.Sqrt(b1 * b1 + b2 * b2)
 		If r = 0 Then
 			alpha = 0
@@ -415,21 +415,21 @@ Public Class RotFVCal3
 			cos = b1 / r : sin = b2 / r
 			If sin = 0 Then
 				If cos > 0 Then
-					alpha = pi
+					alpha = hpai
 				Else
-					alpha = pi + 3.141593!
+					alpha = hpai + Pai
 				End If
 			Else
 				aa = Math.Acos(CDbl(sin)) : alpha = aa
-				If cos < 0 Then alpha = 6.283185! - aa
+				If cos < 0 Then alpha = Dpai - aa
 			End If
 		End If
 	End Sub
 	'変位アセンブリ
 	Private Sub DispAssyA()
-		Dim ie, mp, md, jr As Integer, pi, pp, qq, dd, ee, dx As Single
+		Dim ie, mp, md, jr As Integer, hpai, pp, qq, dd, ee, dx As Single
 		Dim cos, sin As Single
-		pi = 1.5707965
+		hpai = Pai / 2
 		' Turns each cosine/sine pair of Tf into an amplitude RP and an angle Alp in radians.
 		' Example: 3 and 4 give RP 5 and Alp = Acos(0.8) ≈ 0.6435. A zero pair gives angle 0.
 		' A pair whose sine part is 0 gives π/2 or 3π/2, by the sign of the cosine part.
@@ -444,13 +444,13 @@ Public Class RotFVCal3
 					cos = pp / dd : sin = qq / dd
 					If sin = 0 Then
 						If cos > 0 Then
-							dx = pi
+							dx = hpai
 						Else
-							dx = pi + 3.141593!
+							dx = hpai + Pai
 						End If
 					Else
 						ee = Math.Acos(CDbl(sin)) : dx = ee
-						If cos < 0 Then dx = 6.283185! - ee
+						If cos < 0 Then dx = Dpai - ee
 					End If
 				End If
 				md = md + 1 : RP(md) = dd : Alp(md) = dx
@@ -577,10 +577,10 @@ Public Class RotFVCal3
 			mt = NumMat(ii)
 			gp = DataMat(mt, 4) : gm = DataMat(mt, 5)
 			If gm = 0 Then
-				al = 0.7853982448577881 * gp * gp : al1 = 3.1415929794311523 * gp ^ 3 / 32 : sg = 1.333!
+				al = Pai / 4.0 * gp * gp : al1 = Pai * gp ^ 3 / 32 : sg = 1.333!
 			Else
-				al = 0.7853982448577881 * (gp * gp - gm * gm)
-				al1 = 3.1415929794311523 * (gp ^ 4 - gm ^ 4) / gp / 32
+				al = Pai / 4.0 * (gp * gp - gm * gm)
+				al1 = Pai * (gp ^ 4 - gm ^ 4) / gp / 32
 				ram = gm / gp
 				sg = 1 / (0.7666 - 0.3029 * (ram ^ 0.5))
 			End If
@@ -759,7 +759,7 @@ Public Class RotFVCal3
 		For mv = 1 To Nelem + 1
 			yy = Str(mv) : md = 4 * (mv - 1) : ralp = 0
 			For jr = 1 To 4
-				md = md + 1 : cs = RP(md) : aa = Alp(md) * 180! / 3.141593!
+				md = md + 1 : cs = RP(md) : aa = Alp(md) * 180! / Pai
 				yy = yy & ",  " & Str(cs) & ",  " & Str(aa)
 				If jr < 3 Then ralp = ralp + cs * cs
 				If cs > DispMax(jr) Then KDispMax(jr) = mv : DispMax(jr) = cs
@@ -792,7 +792,7 @@ Public Class RotFVCal3
 		yy = "最大変位の節点番号、ωt(°)、変位δR"
 		SwK.WriteLine(yy) : yy = "  " & Str(nrx) & ",  " & Str(kdiv) & ",  " & Str(rmax)
 		SwK.WriteLine(yy)
-		al = kdiv * 3.141593! / 180! : cs = Math.Cos(CDbl(al)) : sn = Math.Sin(CDbl(al))
+		al = kdiv * Pai / 180! : cs = Math.Cos(CDbl(al)) : sn = Math.Sin(CDbl(al))
 		yy = "節点番号，δY、δZ、θy、θz" : SwK.WriteLine("＜変位＞")
 		SwK.WriteLine(yy)
 		'-------------------------------------------
@@ -945,7 +945,7 @@ Public Class RotFVCal3
 			If pivot = 0 Then
 				a0 = "計算実行エラー"
 				MsgBox("ソルバー１の変数番号" & LTrim(Str(k)) & "で" & _
-					"ピボット変数が０になりました。", 0, a0)
+					"ピボット変数が０になりました。", MsgBoxStyle.OkOnly, a0)
 				' A zero pivot stops the whole run, because the caller leaves the Load handler
 				' at once.
 				ierror = -1 : r1.Dispose() : f0.Dispose() : b1.Dispose() : Exit Sub
@@ -1068,7 +1068,7 @@ l0:				Next i
 
 				If mw > 0 Then
 					'   質量の計算
-					dd = 0.7853982448577881 * sw * sw : dc = 0.7853982448577881 * sx * sx
+					dd = Pai / 4.0 * sw * sw : dc = Pai / 4.0 * sx * sx
 					' rm is WheelData(jw,1) times the annular area between sw and sx times ux.
 					' ms, mt and mr accumulate over the parts.
 					mi = dd - dc : rm = tw * mi * ux : ms = ms + rm
@@ -1087,7 +1087,7 @@ l0:				Next i
 	Private Sub WheelSet(ByVal revx As Single)
 		Dim jw, jd, jp, mp, id As Integer
 		Dim m0, i0, ro, dd, r0, r1, r2, rr, aa, dx, x0 As Single
-		dd = 6.283185! * revx
+		dd = Dpai * revx
 		For jw = 1 To Nwheel
 			m0 = WheelProp(jw, 1) : i0 = WheelProp(jw, 3)
 			ro = WheelProp(jw, 2)
@@ -1128,7 +1128,7 @@ l0:				Next i
 			' is otherwise 0.
 			If WheelData(jw, 14) > 0 Then
 				r0 = r0 + WheelData(jw, 14)
-				aa = WheelData(jw, 15) * 3.141593! / 180!
+				aa = WheelData(jw, 15) * Pai / 180!
 			Else
 				aa = 0
 			End If
@@ -1137,9 +1137,9 @@ l0:				Next i
 			Tf(mp + 1) = Tf(mp + 1) + r1 : Tf(mp + 2) = Tf(mp + 2) - r2
 			Tf(mp + 3) = Tf(mp + 3) + r2 : Tf(mp + 4) = Tf(mp + 4) + r1
 			If WheelData(jw, 16) <> 0 Then
-				aa = WheelData(jw, 15) * 3.141593! / 180!
-				dx = WheelData(jw, 16) * 3.141593! / 180!
-				x0 = WheelData(jw, 17) * 3.141593! / 180!
+				aa = WheelData(jw, 15) * Pai / 180!
+				dx = WheelData(jw, 16) * Pai / 180!
+				x0 = WheelData(jw, 17) * Pai / 180!
 				r1 = 0.5 * ro * dx * dd * dd
 				r2 = r1 * Math.Sin(aa + x0)
 				r1 = r1 * Math.Cos(aa + x0)

@@ -420,8 +420,8 @@ Public Class RotFVDat2
     End Sub
 
     Private Sub PasteTreat()
-        Dim c() As Char = {Chr(13)}
-        Dim d() As Char = {Chr(9), Chr(44)}
+        Dim c() As Char = {ControlChars.Cr}
+        Dim d() As Char = {ControlChars.Tab, ","c}
 
         'エラー処理
         If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) = False Then
@@ -434,7 +434,7 @@ Public Class RotFVDat2
         ' Line feeds are dropped and the text is split on carriage returns, so CRLF and CR line
         ' ends give the same rows. Example: "1 tab 2 CRLF 3 tab 4 CRLF" becomes "1 tab 2", "3 tab
         ' 4" and an empty last entry.
-        strArray = Clipboard.GetText.Replace(Chr(10), "").Split(c)
+        strArray = Clipboard.GetText.Replace(vbLf, "").Split(c)
         Dim dim1 As Integer = strArray.Length
         ' A trailing line end leaves an empty last entry, which is not pasted. Empty clipboard
         ' text gives zero rows.

@@ -925,7 +925,7 @@ Public Class RotFVDraw
     Private Sub RotFVDraw_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
         ' Esc clears the highlighted element. KeyPreview lets the form see the key even while the
         ' text box has focus. This is not pushed onto the history.
-        If e.KeyChar = Chr(27) And KmouseElem > 0 Then KmouseElem = 0 : ReDrawExe() 'PicImage 
+        If e.KeyChar = Chr(Keys.Escape) And KmouseElem > 0 Then KmouseElem = 0 : ReDrawExe() 'PicImage 
 
 
     End Sub

@@ -20,7 +20,7 @@ Public Class RotFVMenu
     Private Sub UFileAOpen(ByVal i As Integer)
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret = 7 Then Exit Sub
+        If Ret = vbNo Then Exit Sub
         Fm = UFileA(i) : InOut = 0
         Dim RotatAnalDat As New AnalDat6
         RotatAnalDat.Show()
@@ -79,7 +79,7 @@ Public Class RotFVMenu
         Dim m7 As String = "Ｃ：減衰、Ｋ：剛性"
         Dim m8 As String = "Ｃ行列にはジャイロマトリックスと減衰係数を含む"
         ' Cr is CR+LF. Doubled Cr values leave a blank line between the groups of text in Label1.
-        Cr = Chr(13) + Chr(10)
+        Cr = vbCrLf
         msg = m1 + Cr + m2 + Cr + Cr + m3 + Cr + m4
         msg = msg + Cr + Cr + m5 + Cr + m5a + Cr + Cr + m6 + Cr + m7
         Label1.Text = msg + Cr + Cr + m8
@@ -125,10 +125,9 @@ Public Class RotFVMenu
     Private Sub MenuDisp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDisp.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        ' Any Ret other than 7 lets the action go ahead; 7 is the numeric value of
-        ' MsgBoxResult.No. The same gate guards calculation, post-processing, X3D export and
-        ' RotatVib input.
-        If Ret <> 7 Then
+        ' Any Ret other than vbNo lets the action go ahead. The same gate guards calculation,
+        ' post-processing, X3D export and RotatVib input.
+        If Ret <> vbNo Then
             ' KindPost is set before RotFVPost is created. It is 1 for displacement, 2 for stress,
             ' 3 for animation, 4 for key results and 5 for graph data.
             KindPost = 1 : Dim RotatFVPost As New RotFVPost
@@ -138,7 +137,7 @@ Public Class RotFVMenu
     Private Sub MenuStress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuStress.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             KindPost = 2 : Dim RotatFVPost As New RotFVPost
             RotatFVPost.Show()
         End If
@@ -146,7 +145,7 @@ Public Class RotFVMenu
     Private Sub MenuAnim_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAnim.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             KindPost = 3 : Dim RotatFVPost As New RotFVPost
             RotatFVPost.Show()
         End If
@@ -154,7 +153,7 @@ Public Class RotFVMenu
     Private Sub MenuPostKD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPostKD.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             KindPost = 4 : Dim RotatFVPost As New RotFVPost
             RotatFVPost.Show()
         End If
@@ -162,14 +161,14 @@ Public Class RotFVMenu
     Private Sub MenuEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuEnd.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             End
         End If
     End Sub
     Private Sub MenuCal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCal.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             Dim RotatFVCalc As New RotFVCalc
             RotatFVCalc.Show()
         End If
@@ -211,7 +210,7 @@ Public Class RotFVMenu
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             Dim X3DModOut As New X3DModOut
             X3DModOut.Show()
         End If
@@ -219,7 +218,7 @@ Public Class RotFVMenu
     Private Sub MenuCalMass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCalMass.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             Dim RotVMass As New RotVMass
             RotVMass.Show()
         End If
@@ -227,7 +226,7 @@ Public Class RotFVMenu
     Private Sub MenuFile8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFile8.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             ' InOut 2 is the RotatVib-file input mode; 0 is plain input and 1 is output.
             InOut = 2 : Dim RotatAnalDat As New AnalDat6
             RotatAnalDat.Show()
@@ -236,7 +235,7 @@ Public Class RotFVMenu
     Private Sub MenuGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuGraph.Click
         Dim Ret As Integer
         DataStoreCheck(Ret)
-        If Ret <> 7 Then
+        If Ret <> vbNo Then
             KindPost = 5 : Dim RotFVPost As New RotFVPost
             RotFVPost.Show()
         End If

@@ -1028,7 +1028,7 @@ Public Class RotFVPos3
                         If Kdef > 0 Then  ' 3 dimension eye -> model  
                             ' EyeAngle is the eye elevation in degrees, e.g. 45 when Eyeh equals
                             ' Rlenmodel.
-                            EyeAngle = Math.Atan(Eyeh / Rlenmodel) * 180 / 3.14159265F
+                            EyeAngle = Math.Atan(Eyeh / Rlenmodel) * 180 / PI
                             ' The Xt turn sits between the tilt by 90 - EyeAngle and the tilt back
                             ' by EyeAngle - 90. Matrix products do not commute, so this order must
                             ' stay.

@@ -196,7 +196,7 @@ Public Class RotFVPos5
     End Sub
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             KmeshDisp = Val(TextBox1.Text)
             ' Enter accepts steps 0 to MeshRev and updates the speed label.
             If KmeshDisp > MeshRev Or KmeshDisp < 0 Then

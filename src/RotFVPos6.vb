@@ -1055,7 +1055,7 @@ Public Class RotFVPos6
                             ' While Eyeh and Rlenmodel both come from the factors, this equals
                             ' atan(HFactor / DistFactor). With 1 and 3 it is about 18.4 degrees,
                             ' so the first tilt is about 71.6.
-                            EyeAngle = CType(Math.Atan(Eyeh / Rlenmodel) * 180.0 / 3.141593F, Single)
+                            EyeAngle = CType(Math.Atan(Eyeh / Rlenmodel) * 180.0 / Pai, Single)
                             ' Tilt by 90 - EyeAngle, turn by vrot, then tilt back, so the turn is
                             ' made in a frame tilted by the viewing angle. The order of the two
                             ' TmatMulti calls decides the combined matrix, so keep it as is.

@@ -671,7 +671,7 @@ Public Class RotFVPos9
         gr.Dispose() : font1.Dispose() : brush1.Dispose()
 
         ' アニメーション開始
-        dw1 = 3.141593 / 180 ' 度→ラディアン変換係数
+        dw1 = Pai / 180 ' 度→ラディアン変換係数
         For i = 0 To ud
             If TimeWait > 0 Then
                 ' The wait is timed from before the displacement calculation, so the calculation
@@ -850,7 +850,7 @@ Public Class RotFVPos9
 
 
         ' アニメーション開始
-        dw1 = 3.141593 / 180 ' 度→ラディアン変換係数
+        dw1 = Pai / 180 ' 度→ラディアン変換係数
         For i = 0 To ud
             Kstep = i
             AngleN = i * DOmegat
@@ -1069,7 +1069,7 @@ Public Class RotFVPos9
                         If ikind > 0 Then
                             ' Eye angle in degrees. The model is tilted by 90° minus this angle,
                             ' turned, then tilted back, so the turn follows the line of sight.
-                            EyeAngle = Math.Atan(Eyeh / Rlenmodel) * 180 / 3.1415929794311523
+                            EyeAngle = Math.Atan(Eyeh / Rlenmodel) * 180 / Pai
                             Call TmatrixCalE(90 - EyeAngle, 0, 0, TransMat)
                             ' ここで、軸方向をx軸回りの回転に揃える             
                             Call TmatrixCalD(0, 0, RotAngle, TmatZ1)

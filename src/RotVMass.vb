@@ -54,8 +54,8 @@ Public Class RotVMass
             D2 = DiscData(KP, 3)
             Thick = DiscData(KP, 4)
             ' *** 軸方向円板 *** 
-            I1 = CDbl(pi) / 4 * D1 ^ 2
-            I2 = CDbl(pi) / 4 * D2 ^ 2
+            I1 = PI / 4 * D1 ^ 2
+            I2 = PI / 4 * D2 ^ 2
             Isum = I1 - I2
             rho = DiscData(KP, 1)
             ' With rho 7850, D1 0.3, D2 0.1 and Thick 0.05, the mass is 7850 × 0.06283 × 0.05,
@@ -95,10 +95,10 @@ Public Class RotVMass
             '*** 質量の計算 ***
             If Tube = 0 Then
                 ' *** 円柱 *** 
-                SecArea = CDbl(pi) / 4 * Dia ^ 2
+                SecArea = PI / 4 * Dia ^ 2
             Else
                 ' *** 円管 *** 
-                SecArea = CDbl(pi) / 4 * (Dia ^ 2 - Tube ^ 2)
+                SecArea = PI / 4 * (Dia ^ 2 - Tube ^ 2)
             End If
             ' Element KN spans node KN to KN+1, so Xdata needs Nelem+1 entries, and the nodes must
             ' ascend for the length to be positive.
@@ -237,8 +237,8 @@ Public Class RotVMass
                 If (N > 0) Then
                     ' *** 軸方向長さに分けて計算 *** 
                     ' *** 質量の計算 ***
-                    I1 = CDbl(pi) / 4 * Rout ^ 2
-                    I2 = CDbl(pi) / 4 * Rin ^ 2
+                    I1 = PI / 4 * Rout ^ 2
+                    I2 = PI / 4 * Rin ^ 2
                     Isum = I1 - I2
                     ' Each section uses the disc annulus formula with PLR1 as the density.
                     WT = PLR1 * Isum * ThickL
