@@ -1602,7 +1602,7 @@ Next1:
         Dim timp As Date, time As Single, th As Single, thh As Single, thm As Single
         timp = Now
         If ktim > 0 Then                          ' 計算時間の書き込み
-            time = CSng(DateDiff(DateInterval.Second, Timst, timp))
+            time = DateDiff(DateInterval.Second, Timst, timp)
             thh = Int(time / 3600)
             time = time - thh * 3600
             thm = Int(time / 60)

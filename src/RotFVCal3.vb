@@ -222,8 +222,8 @@ Public Class RotFVCal3
 			xi = 0
 		End If
 		dv = com1 * r0 * aa * aa
-		rr = 0.5 * dv * Math.Cos(CDbl(xi))
-		kk = 0.5 * dv * Math.Sin(CDbl(xi))
+		rr = 0.5 * dv * Math.Cos(xi)
+		kk = 0.5 * dv * Math.Sin(xi)
 		mb = 8 * (ie - 1)
 		' Half of the element's unbalance force goes to each node, split into cosine and sine
 		' parts by the phase xi.
@@ -241,8 +241,8 @@ Public Class RotFVCal3
 			dd = DataElem(ie, 3) * Pai / 180!
 			rx = DataElem(ie, 4) * Pai / 180!
 			dv = 0.5 * iu * dx * dd * aa * aa
-			rr = 0.5 * dv * Math.Cos(CDbl(xi + rx))
-			kk = 0.5 * dv * Math.Sin(CDbl(xi + rx))
+			rr = 0.5 * dv * Math.Cos(xi + rx)
+			kk = 0.5 * dv * Math.Sin(xi + rx)
 			mb = 8 * (ie - 1)
 			Tf(mb + 5) = Tf(mb + 5) + rr
 			Tf(mb + 6) = Tf(mb + 6) - kk
@@ -420,7 +420,7 @@ Public Class RotFVCal3
 					alpha = hpai + Pai
 				End If
 			Else
-				aa = Math.Acos(CDbl(sin)) : alpha = aa
+				aa = Math.Acos(sin) : alpha = aa
 				If cos < 0 Then alpha = Dpai - aa
 			End If
 		End If
@@ -449,7 +449,7 @@ Public Class RotFVCal3
 							dx = hpai + Pai
 						End If
 					Else
-						ee = Math.Acos(CDbl(sin)) : dx = ee
+						ee = Math.Acos(sin) : dx = ee
 						If cos < 0 Then dx = Dpai - ee
 					End If
 				End If
@@ -472,8 +472,8 @@ Public Class RotFVCal3
 		' keeps its incoming value and rmax is 0.
 		For ix = 0 To 199
 			wa = ix * w0
-			aj = r1 * Math.Sin(CDbl(wa + al1))
-			ak = r2 * Math.Sin(CDbl(wa + al2))
+			aj = r1 * Math.Sin(wa + al1)
+			ak = r2 * Math.Sin(wa + al2)
 			ee = aj * aj + ak * ak
 			If ee > we Then we = ee : kdiv = ix
 		Next ix
@@ -792,7 +792,7 @@ Public Class RotFVCal3
 		yy = "最大変位の節点番号、ωt(°)、変位δR"
 		SwK.WriteLine(yy) : yy = "  " & Str(nrx) & ",  " & Str(kdiv) & ",  " & Str(rmax)
 		SwK.WriteLine(yy)
-		al = kdiv * Pai / 180! : cs = Math.Cos(CDbl(al)) : sn = Math.Sin(CDbl(al))
+		al = kdiv * Pai / 180! : cs = Math.Cos(al) : sn = Math.Sin(al)
 		yy = "節点番号，δY、δZ、θy、θz" : SwK.WriteLine("＜変位＞")
 		SwK.WriteLine(yy)
 		'-------------------------------------------
@@ -801,7 +801,7 @@ Public Class RotFVCal3
 		For mv = 1 To Nelem + 1
 			yy = Str(mv) : md = 4 * (mv - 1)
 			For jr = 1 To 4
-				md = md + 1 : phi = Alp(md) : ralp = RP(md) * Math.Sin(CDbl(al + phi))
+				md = md + 1 : phi = Alp(md) : ralp = RP(md) * Math.Sin(al + phi)
 				' RP is overwritten with the instantaneous value at angle al, so the
 				' amplitudes are lost after this point.
 				yy = yy & ",  " & Str(ralp) : RP(md) = ralp

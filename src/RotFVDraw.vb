@@ -312,7 +312,7 @@ Public Class RotFVDraw
                     '''' 番号表示
                     If KdispENum > 0 Then
                         x1 = XD(k1, 0) : y1 = YD(k1, 0) : XYCalc(x1, y1)
-                        f2 = "[" & LTrim(CInt(k1)) & "]"
+                        f2 = "[" & LTrim(k1) & "]"
                         gr.DrawString(f2, fntb, br2, x1, y1)
                     End If
                 End If

@@ -114,12 +114,12 @@ Public Class RotFVPos6
         Dim Xscbuf, Yscbuf As Single
         If KnumSize < 1 Then KnumSize = 8
         ' Element numbers are 20% larger and rounded, so size 8 gives 10.
-        KnumSb = CType(KnumSize * 1.2 + 0.5, Integer)
+        KnumSb = KnumSize * 1.2 + 0.5
         '文字の設定
-        Dim numff1 As New Font("ＭＳ ゴシック", CType(KnumSize, Single))
-        Dim numff2 As New Font("ＭＳ ゴシック", CType(KnumSb, Single), System.Drawing.FontStyle.Bold)
+        Dim numff1 As New Font("ＭＳ ゴシック", KnumSize)
+        Dim numff2 As New Font("ＭＳ ゴシック", KnumSb, System.Drawing.FontStyle.Bold)
         Dim p1 As New Pen(Color.Black)
-        p1.Width = CType(LineWidth, Single)
+        p1.Width = LineWidth
 
         '要素の計算、線表示
         For k = KE1 To KE2
@@ -158,8 +158,8 @@ Public Class RotFVPos6
                 gr.DrawLine(p1, Xsc(1), Ysc(1), Xsc(2), Ysc(2))
                 '要素番号
                 If KdispENum > 0 Then
-                    a = CType(0.5 * (Xsc(1) + Xsc(2)), Single)
-                    b = CType(0.5 * (Ysc(1) + Ysc(2)), Single)
+                    a = 0.5 * (Xsc(1) + Xsc(2))
+                    b = 0.5 * (Ysc(1) + Ysc(2))
                     linebuf = LTrim(Str(k))
                     Xscbuf = a - 1.0F
                     Yscbuf = b
@@ -231,13 +231,13 @@ Public Class RotFVPos6
                     End If
                     aa = 0.0F
                     For l = 1 To 2
-                        aa = CType(aa + Tdisp(j, l) ^ 2, Single)
+                        aa = aa + Tdisp(j, l) ^ 2
                     Next l
                     If aa > deltamax Then deltamax = aa
                 Next k
             End If
         Next i
-        deltamax = CType(Math.Sqrt(deltamax), Single)
+        deltamax = Math.Sqrt(deltamax)
     End Sub
     ''' <summary>
     ''' Leaves a 40 pixel margin on every side, so a 600 x 450 box gives 40..560 by 40..410.
@@ -246,10 +246,10 @@ Public Class RotFVPos6
         '2010/7/17 Wendous Vista対応
 
         '変位図相当の描画サイズを設定
-        Xlower = CType(40, Single)
-        Xupper = CType(PictureBox1.Width - 40, Single)
-        Ylower = CType(40, Single)
-        Yupper = CType(PictureBox1.Height - 40, Single)
+        Xlower = 40
+        Xupper = PictureBox1.Width - 40
+        Ylower = 40
+        Yupper = PictureBox1.Height - 40
     End Sub
     Private Sub DrawExecute(ByRef gr As Graphics)
         Dim i, k, l, j As Integer
@@ -277,7 +277,7 @@ Public Class RotFVPos6
             ' distances used by later zooms.
             If Rlenmax = 0.0F Then Rlenmax = rlenmaxb
             For l = 1 To 3
-                CenterPos(l) = CType(0.5 * (AxisMin(l) + AxisMax(l)), Single)
+                CenterPos(l) = 0.5 * (AxisMin(l) + AxisMax(l))
             Next l
 
             '　モデルの重心座標
@@ -325,7 +325,7 @@ Public Class RotFVPos6
             Rlenmodel = Rlenmax * DistFactor
             Call CoordiChange(Rlenmodel)
             Call CoordiChange2(Rlenmodel)
-            rlenmodel2 = CType(0.8 * Rlenmax, Single)
+            rlenmodel2 = 0.8 * Rlenmax
             Call PerspecCalc(KE1, KE2, rlenmodel2, Xview, Yview, Zview, Xscreen, Yscreen)
             Call PerspecCalc(KE1, KE2, rlenmodel2, Xview2, Yview2, Zview2, Xscreen2, Yscreen2)
             Call AxisCheckS(KE1, KE2, XaxisMin, XaxisMax, YaxisMin, YaxisMax, Xscreen, Yscreen)
@@ -402,18 +402,18 @@ Public Class RotFVPos6
         Dim pt1, pt2 As Point
 
         If Xmouse(1) <= Xmouse(2) Then
-            pt1.X = CType(Xmouse(1), Integer)
-            pt2.X = CType(Xmouse(2), Integer)
+            pt1.X = Xmouse(1)
+            pt2.X = Xmouse(2)
         Else
-            pt1.X = CType(Xmouse(2), Integer)
-            pt2.X = CType(Xmouse(1), Integer)
+            pt1.X = Xmouse(2)
+            pt2.X = Xmouse(1)
         End If
         If Ymouse(1) <= Ymouse(2) Then
-            pt1.Y = CType(Ymouse(1), Integer)
-            pt2.Y = CType(Ymouse(2), Integer)
+            pt1.Y = Ymouse(1)
+            pt2.Y = Ymouse(2)
         Else
-            pt1.Y = CType(Ymouse(2), Integer)
-            pt2.Y = CType(Ymouse(1), Integer)
+            pt1.Y = Ymouse(2)
+            pt2.Y = Ymouse(1)
         End If
         pt1 = PictureBox1.PointToScreen(pt1)
         pt2 = PictureBox1.PointToScreen(pt2)
@@ -461,7 +461,7 @@ Public Class RotFVPos6
         '軸ラインの設定
         Dim GridPen As New Pen(Color.Purple)
         '文字の設定
-        Dim NumFont As New Font("ＭＳ ゴシック", CType(10, Single), System.Drawing.FontStyle.Bold)
+        Dim NumFont As New Font("ＭＳ ゴシック", 10, System.Drawing.FontStyle.Bold)
         GridPen.Width = 3.0F
 
         '節点マーク
@@ -493,8 +493,8 @@ Public Class RotFVPos6
         ' This is the centre of the screen range. A node in the upper half gets its label above,
         ' 54 pixels for three lines, or below if that passes y 10. A node in the lower half gets
         ' it below, or above if that comes within 50 pixels of Yupper.
-        a = CType(0.5 * (XaxisMax + XaxisMin), Single)
-        displ = CType(0.5 * (YaxisMax + YaxisMin), Single)
+        a = 0.5 * (XaxisMax + XaxisMin)
+        displ = 0.5 * (YaxisMax + YaxisMin)
         Call XYCalc(a, displ)
         a = Ysc
         If Ysc < displ Then
@@ -505,9 +505,7 @@ Public Class RotFVPos6
             If Yupper < Ysc + 50.0F Then Ysc = a - rr - 54.0F
         End If
         '変位の計算
-        Disp = CType(Math.Sqrt( _
-                    (Dispv(1) ^ 2) + (Dispv(2) ^ 2) _
-                    ), Single)
+        Disp = Math.Sqrt((Dispv(1) ^ 2) + (Dispv(2) ^ 2))
         linebuf = "全δ" & Str(Disp) & vbCrLf
         linebuf = linebuf & "δY " & Str(Dispv(1)) & vbCrLf
         linebuf = linebuf & "δZ " & Str(Dispv(2))
@@ -564,7 +562,7 @@ Public Class RotFVPos6
         Dim gb As System.Drawing.Color
 
         Dim ElemPen As New Pen(Color.Black, 4.0F)
-        ElemPen.Width = CType(LineWidth, Single)
+        ElemPen.Width = LineWidth
 
         '要素の計算、線表示
         For k = KE1 To KE2
@@ -607,8 +605,8 @@ Public Class RotFVPos6
         gr.Dispose()
 
         gr = PictureBox1.CreateGraphics
-        w = CType(DrawRatio * PicImage.Width, Integer)
-        h = CType(DrawRatio * PicImage.Height, Integer)
+        w = DrawRatio * PicImage.Width
+        h = DrawRatio * PicImage.Height
         gr.Clear(Color.White)
         gr.DrawImage(PicImage, Xmove, Ymove, w, h)
         gr.Dispose()
@@ -634,18 +632,18 @@ Public Class RotFVPos6
             OldValue(1) = DistFactor
             OldValue(2) = HFactor
         End If
-        DistFactor = CType(Val(TextBox1.Text), Single)
-        HFactor = CType(Val(TextBox2.Text), Single)
-        ' Val turns non-numeric text into 0 and CType rounds, so "2.6" becomes 3. The clamp then
-        ' keeps the width between 1 and 3; for example, 0 becomes 1.
-        LineWidth = CType(Val(TextBox3.Text), Integer)
+        DistFactor = Val(TextBox1.Text)
+        HFactor = Val(TextBox2.Text)
+        ' Val turns non-numeric text into 0 and the Integer rounds it, so "2.6" becomes 3. The
+        ' clamp then keeps the width between 1 and 3; for example, 0 becomes 1.
+        LineWidth = Val(TextBox3.Text)
         If LineWidth < 1 Then
             LineWidth = 1
         ElseIf LineWidth > 3 Then
             LineWidth = 3
         End If
         ' Not clamped here; DispDraw replaces anything below 1 with 8.
-        KnumSize = CType(Val(TextBox5.Text), Integer)
+        KnumSize = Val(TextBox5.Text)
 
         If InitFlag > 0 Then
             For i = 1 To 2 '（StackOverFlow防止のためOldValueの配列数字は2で一定化）
@@ -938,20 +936,20 @@ Public Class RotFVPos6
                             ' The corners are kept ordered so the frame width and height are never
                             ' negative.
                             If Xmouse(1) > Xmouse(2) Then
-                                i = CType(Xmouse(1), Integer)
+                                i = Xmouse(1)
                                 Xmouse(1) = Xmouse(2)
                                 Xmouse(2) = i
                             End If
                             If Ymouse(1) > Ymouse(2) Then
-                                i = CType(Ymouse(1), Integer)
+                                i = Ymouse(1)
                                 Ymouse(1) = Ymouse(2)
                                 Ymouse(2) = i
                             End If
 
-                            XYfocus.X = CType(Xmouse(1), Integer)
-                            XYfocus.Y = CType(Ymouse(1), Integer)
-                            XYfocus.Width = CType(Xmouse(2) - Xmouse(1), Integer)
-                            XYfocus.Height = CType(Ymouse(2) - Ymouse(1), Integer)
+                            XYfocus.X = Xmouse(1)
+                            XYfocus.Y = Ymouse(1)
+                            XYfocus.Width = Xmouse(2) - Xmouse(1)
+                            XYfocus.Height = Ymouse(2) - Ymouse(1)
 
                             Call DrawFocusRect2()
                             KmouseDrag = 2
@@ -978,8 +976,8 @@ Public Class RotFVPos6
                             ytg = Ymove + Ym1 - Ym0
 
                             Dim gr As Graphics = PictureBox1.CreateGraphics
-                            w = CType(DrawRatio * PicImage.Width, Integer)
-                            h = CType(DrawRatio * PicImage.Height, Integer)
+                            w = DrawRatio * PicImage.Width
+                            h = DrawRatio * PicImage.Height
                             gr.Clear(Color.White)
                             gr.DrawImage(PicImage, xtg, ytg, w, h)
                             gr.Dispose()
@@ -1004,21 +1002,21 @@ Public Class RotFVPos6
             If KeyShift > 0 Then
                 KindRot = 1
                 InitFlag = 2
-                li = CType(Xmouse(2) - Xmouse(1), Integer)
-                lj = CType(Ymouse(2) - Ymouse(1), Integer)
+                li = Xmouse(2) - Xmouse(1)
+                lj = Ymouse(2) - Ymouse(1)
                 ' A drag of 50 pixels or less in both directions does nothing, not even a redraw.
                 If Math.Abs(li) > 50 Or Math.Abs(lj) > 50 Then
                     ' The outer 20% bands decide the kind of turn. A drag kept inside the top or
                     ' bottom band, or inside the left or right band, turns by the drag length.
                     ' Anything else goes to RotateCalc by quadrant.
-                    x1 = CType(0.2 * PictureBox1.Width, Single)
-                    x2 = CType(0.8 * PictureBox1.Width, Single)
-                    yc1 = CType(0.2 * PictureBox1.Height, Single)
-                    yc2 = CType(0.8 * PictureBox1.Height, Single)
+                    x1 = 0.2 * PictureBox1.Width
+                    x2 = 0.8 * PictureBox1.Width
+                    yc1 = 0.2 * PictureBox1.Height
+                    yc2 = 0.8 * PictureBox1.Height
                     If (Ymouse(1) < yc1 And Ymouse(2) < yc1) _
                         Or (Ymouse(1) > yc2 And Ymouse(2) > yc2) Then '視角の回転
                         'ＹＺ平面内の平行移動　+TransMat　 +が修正点
-                        a = CType(3.0 * li / 50.0F, Single)
+                        a = 3.0 * li / 50.0F
                         ' The angle is 3 per 50 pixels of horizontal drag, so a 100 pixel drag
                         ' gives 6.
                         Call TmatrixCalD(0.0F, 0.0F, a, TransMat)
@@ -1027,7 +1025,7 @@ Public Class RotFVPos6
                     ElseIf (Xmouse(1) < x1 And Xmouse(2) < x1) _
                       Or (Xmouse(1) > x2 And Xmouse(2) > x2) Then
                         ' The same scale applies here, using the vertical drag.
-                        a = CType(3.0 * lj / 50.0F, Single)
+                        a = 3.0 * lj / 50.0F
                         Call TmatrixCalD(a, 0.0F, 0.0F, TransMat)
                         Call ModelTrans(Npoint, Xmodel, Ymodel, Zmodel)
                         Call ModelTrans(Npoint, Xmodel2, Ymodel2, Zmodel2)
@@ -1055,7 +1053,7 @@ Public Class RotFVPos6
                             ' While Eyeh and Rlenmodel both come from the factors, this equals
                             ' atan(HFactor / DistFactor). With 1 and 3 it is about 18.4 degrees,
                             ' so the first tilt is about 71.6.
-                            EyeAngle = CType(Math.Atan(Eyeh / Rlenmodel) * 180.0 / Pai, Single)
+                            EyeAngle = Math.Atan(Eyeh / Rlenmodel) * 180.0 / Pai
                             ' Tilt by 90 - EyeAngle, turn by vrot, then tilt back, so the turn is
                             ' made in a frame tilted by the viewing angle. The order of the two
                             ' TmatMulti calls decides the combined matrix, so keep it as is.
@@ -1091,10 +1089,10 @@ Public Class RotFVPos6
                     If li = MsgBoxResult.Yes Then
                         ' The rectangle corners go back from control to bitmap coordinates,
                         ' undoing pan and zoom, before MouseCalc.
-                        Xmouse(1) = CType((yc1 - Xmove) / DrawRatio, Single)
-                        Ymouse(1) = CType((yc2 - Ymove) / DrawRatio, Single)
-                        Xmouse(2) = CType((y1 - Xmove) / DrawRatio, Single)
-                        Ymouse(2) = CType((y2 - Ymove) / DrawRatio, Single)
+                        Xmouse(1) = (yc1 - Xmove) / DrawRatio
+                        Ymouse(1) = (yc2 - Ymove) / DrawRatio
+                        Xmouse(2) = (y1 - Xmove) / DrawRatio
+                        Ymouse(2) = (y2 - Ymove) / DrawRatio
                         Call MouseCalc()
 
                         mx = KE1
@@ -1165,8 +1163,8 @@ Public Class RotFVPos6
             End If
             ' This is the cursor offset from the image origin. The new origin keeps that bitmap
             ' point under the cursor: a cursor at 300 with Xmove 0 zoomed in gives Xmove -30.
-            i = CType(e.X - Xmove, Integer)
-            j = CType(e.Y - Ymove, Integer)
+            i = e.X - Xmove
+            j = e.Y - Ymove
             Dim gr As Graphics = PictureBox1.CreateGraphics
 
             DrawRatio = c * DrawRatio
@@ -1174,8 +1172,8 @@ Public Class RotFVPos6
             Ymove = e.Y - c * j
             '平行移動量の計算をし直し　cは描画領域の縮小率 e/Delは画面の縮小
 
-            w = CType(DrawRatio * PicImage.Width, Integer)
-            h = CType(DrawRatio * PicImage.Height, Integer)
+            w = DrawRatio * PicImage.Width
+            h = DrawRatio * PicImage.Height
 
             gr.Clear(Color.White)
             gr.DrawImage(PicImage, Xmove, Ymove, w, h)
@@ -1189,20 +1187,20 @@ Public Class RotFVPos6
         Dim gr As Graphics = e.Graphics
         Dim linebuf As String
         '文字の設定
-        Dim g1 As New Font("ＭＳ ゴシック", CType(12, Single))
-        Dim g2 As New Font("ＭＳ ゴシック", CType(10, Single))
+        Dim g1 As New Font("ＭＳ ゴシック", 12)
+        Dim g2 As New Font("ＭＳ ゴシック", 10)
         Dim myBrush As Brush = New SolidBrush(Color.Black)
 
-        gr.DrawString(Title, g1, myBrush, CType(20, Single), CType(20, Single))
-        gr.DrawString(LabBuf, g2, myBrush, CType(20, Single), CType(40, Single))
+        gr.DrawString(Title, g1, myBrush, 20, 20)
+        gr.DrawString(LabBuf, g2, myBrush, 20, 40)
         linebuf = "    視点とモデルの距離倍率＝"
         linebuf = linebuf & Str(DistFactor)
-        gr.DrawString(linebuf, g2, myBrush, CType(20, Single), CType(60, Single))
+        gr.DrawString(linebuf, g2, myBrush, 20, 60)
         linebuf = "    視点の高さ倍率＝"
         linebuf = linebuf & Str(HFactor)
-        gr.DrawString(linebuf, g2, myBrush, CType(20, Single), CType(80, Single))
+        gr.DrawString(linebuf, g2, myBrush, 20, 80)
         linebuf = "変位作画の倍率" & Str(DispRatio)
-        gr.DrawString(linebuf, g2, myBrush, CType(20, Single), CType(100, Single))
+        gr.DrawString(linebuf, g2, myBrush, 20, 100)
         ' Prints the bitmap as drawn, without screen zoom or pan, stretched to 600 x 450 page
         ' units whatever its size.
         gr.DrawImage(PictureBox1.Image, 20, 120, 600, 450)
@@ -1345,7 +1343,7 @@ Public Class RotFVPos6
     End Sub
 
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-        DispRatio = CType(Val(TextBox6.Text), Single)
+        DispRatio = Val(TextBox6.Text)
         ' DispRatio is not part of the history, and since Nstore is not raised this view
         ' overwrites the newest slot.
         Call AxisSet(DispRatio, Tdisp)
