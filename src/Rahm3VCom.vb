@@ -1257,10 +1257,10 @@ Next1:
     Public Sub ElemSearch(ByRef k1 As Integer, ByRef k2 As Integer, ByRef xsb() As Single, ByRef ysb() As Single)
         Dim i As Integer, ie As Integer, j As Integer
         Dim bufa As Single, ke1c As Integer, ke2c As Integer
-        Dim nodex(0 To Nelem) As Integer, kdraw As Integer
+        Dim kdrawE(0 To Nelem) As Integer, kdraw As Integer
         '
         For i = 1 To Nelem
-            nodex(i) = KdrawElem(i)
+            kdrawE(i) = KdrawElem(i)
         Next
         kdraw = 0
         For i = 1 To Nelem
@@ -1282,13 +1282,13 @@ Next1:
                                         KdrawElem(i) = 1
                                         If kdraw = 0 Then
                                             kdraw = 1
-                                            ke2c = i
                                             ke1c = i
+                                            ke2c = i
                                         Else
-                                            If i < ke2c Then
-                                                ke2c = i
-                                            ElseIf i > ke1c Then
+                                            If i < ke1c Then
                                                 ke1c = i
+                                            ElseIf i > ke2c Then
+                                                ke2c = i
                                             End If
                                         End If
                                     End If
@@ -1306,15 +1306,13 @@ Next1:
                 Next
             End If
         Next
-        ' ke2c holds the smallest selected element number and ke1c the largest, so k1 ≤ k2 on
-        ' return.
-        k1 = ke2c
-        k2 = ke1c
-        ' If nothing was selected, ke2c keeps its default of 0. The flags saved in nodex are then
+        k1 = ke1c
+        k2 = ke2c
+        ' If nothing was selected, ke1c keeps its default of 0. The flags saved in kdrawE are then
         ' restored, so an empty box leaves the view unchanged, and k1 and k2 come back as 0.
         If k1 = 0 Then
             For i = 1 To Nelem
-                KdrawElem(i) = nodex(i)
+                KdrawElem(i) = kdrawE(i)
             Next
         End If
     End Sub

@@ -1153,7 +1153,7 @@ l0:				Next i
 		Dim ent, sg, sg2 As String, i, k, j, lf As Integer
 		Dim ipitx, kpitx, mp, krx, ia As Integer
 		Dim mt, ie, jq, jf, jt, ip, nconv, nx, ierror, Nbd As Integer
-		Dim OmegaT, str3, sa, rt, dt, epsx As Single
+		Dim revx, ddri, sa, rt, dt, epsx As Single
 		Dim dr, dri As Single
 		Dim gx As System.Drawing.Graphics = PictureBox1.CreateGraphics
 		Dim g0 As System.Drawing.Graphics = PictureBox2.CreateGraphics
@@ -1187,7 +1187,7 @@ l0:				Next i
 		If MeshRev > 0 Then dr = (RevMax - RevMin) / MeshRev Else dr = 0
 		' Each speed advances the bar by 1/(MeshRev+1). With MeshRev 4 it reads 20, 40, 60, 80
 		' and 100.
-		dri = 0 : str3 = 1 / (MeshRev + 1)
+		dri = 0 : ddri = 1 / (MeshRev + 1)
 		For krx = 0 To MeshRev
 			ia = 1 : TimCal(ia, sg2) : sg = "回転数ﾒｯｼｭNo." & Str(krx) & "   " & sg2
 			'[Graphics l] :プロｸﾞﾚｽのクリア
@@ -1197,11 +1197,11 @@ l0:				Next i
 			' The last mesh point takes RevMax directly instead of adding up dr. Example:
 			' RevMin 10, RevMax 50 and MeshRev 4 give 10, 20, 30, 40 and 50.
 			If krx = 0 Then
-				OmegaT = RevMin
+				revx = RevMin
 			ElseIf krx < MeshRev Then
-				OmegaT = RevMin + krx * dr
+				revx = RevMin + krx * dr
 			ElseIf krx = MeshRev Then
-				OmegaT = RevMax
+				revx = RevMax
 			End If
 			' RPx is cleared for every speed, so the first iteration sees only the
 			' eccentricities of elements, discs and bearings.
@@ -1219,14 +1219,14 @@ l0:				Next i
 				Next i
 				Application.DoEvents() : jq = 0
 				For ie = 1 To Nelem
-					Call ElemMatrix2(ie, OmegaT)
+					Call ElemMatrix2(ie, revx)
 					Call Store() '要素マトリックスを全体へ組み込む
 					If jq < 99 Then jq = jq + 1 Else Application.DoEvents() : jq = 0
 				Next ie
-				If Ndisc > 0 Then Call DiscSet(OmegaT)
-				If Nwheel > 0 Then Call WheelSet(OmegaT)
+				If Ndisc > 0 Then Call DiscSet(revx)
+				If Nwheel > 0 Then Call WheelSet(revx)
 				If Nspring > 0 Then Call SpringSet1() 'バネ定数セット
-				If Ndamp > 0 Then Call DampSet(OmegaT)
+				If Ndamp > 0 Then Call DampSet(revx)
 				' The loads are copied before RestCond zeroes the restrained rows of Tf.
 				' ResFile3 and ForceCalc use this copy for the reactions.
 				For i = 1 To Nall : Tfb(i) = Tf(i) : Next i
@@ -1296,9 +1296,9 @@ l0:				Next i
 			'---------------------------------------------
 			'   不均衡応力と応力及び力の計算
 			'---------------------------------------------
-			Call ResFile3(nconv, nx, krx, epsx, OmegaT)
-			Call ForceCalc(OmegaT)
-			dri = dri + str3 : ProgressBar1.Value = CInt(100 * dri)
+			Call ResFile3(nconv, nx, krx, epsx, revx)
+			Call ForceCalc(revx)
+			dri = dri + ddri : ProgressBar1.Value = CInt(100 * dri)
 		Next krx
 		Call ResFile4()
 		'--------------------

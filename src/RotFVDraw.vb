@@ -210,7 +210,7 @@ Public Class RotFVDraw
         Dim meg1 As String, f2 As String
         Dim k1 As Integer, i As Integer, N As Integer, ka As Integer, k2 As Integer
         Dim k3 As Integer, A As Single, A1 As Single
-        Dim x0 As Single, y0 As Single, x1 As Single, y1 As Single, xmin As Single, ymin As Single, xmax As Single, ymax As Single
+        Dim x0 As Single, y0 As Single, x1 As Single, y1 As Single
         Dim kb(3) As Integer
 
         ' A pending KmouseDchange rebuilds the constrained-node marks. ReDim clears the old marks
@@ -232,13 +232,11 @@ Public Class RotFVDraw
         Dim br2 As Brush = New SolidBrush(Color.Green)
         Dim br3 As Brush = New SolidBrush(Color.Blue)
 
-        xmin = gr.DpiX : ymin = gr.DpiY
-        xmax = Xupper - Xlower : ymax = Yupper - Ylower
 
         ' InitFlag 0 fits the axis range to the shapes now flagged for drawing. With 1 the
         ' previous range is kept, so highlight, Esc and redraw leave the scale unchanged.
         If InitFlag = 0 Then AxisCheck(KE1, KE2, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
-        DrawScale(xmin, ymin, xmax, ymax, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
+        DrawScale(gr.DpiX, gr.DpiY, Xupper - Xlower, Yupper - Ylower, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
         CenterLine(gr)
         meg1 = "X座標 " & Str(XaxisMin) & "～" & Str(XaxisMax)
         meg1 = meg1 & "    Y座標 " & Str(YaxisMin) & "～" & Str(YaxisMax)

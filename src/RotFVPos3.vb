@@ -182,8 +182,8 @@ Public Class RotFVPos3
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
-        Dim WindowsRForm As New MouseShift
-        WindowsRForm.Show()
+        Dim MouseWin As New MouseShift
+        MouseWin.Show()
     End Sub
 
     '----    public & private procedures  -----
@@ -320,8 +320,8 @@ Public Class RotFVPos3
         Dim pen2 As New Pen(Color.Black)
         If KnumSize < 1 Then KnumSize = 8
         Dim Fnt As System.Drawing.Font = New Font("ＭＳ ゴシック", KnumSize)
-        Dim Blu As Brush = New SolidBrush(Color.Red)
-        Dim Blus As Brush = New SolidBrush(Color.Blue)
+        Dim redBrush As Brush = New SolidBrush(Color.Red)
+        Dim blueBrush As Brush = New SolidBrush(Color.Blue)
 
         krc = 0  'free
         For ie = KE1 To KE2
@@ -400,9 +400,9 @@ Public Class RotFVPos3
                             ywk1 = yel + 1
                             gr.DrawString(fdata, Fnt, Brushes.White, xwk1, ywk1)
                             If Se > 0 Then
-                                gr.DrawString(fdata, Fnt, Blu, xel, yel)
+                                gr.DrawString(fdata, Fnt, redBrush, xel, yel)
                             Else
-                                gr.DrawString(fdata, Fnt, Blus, xel, yel)
+                                gr.DrawString(fdata, Fnt, blueBrush, xel, yel)
                             End If
                         End If
                     End If
@@ -474,13 +474,13 @@ Public Class RotFVPos3
                 ywk1 = yel + 1
                 gr.DrawString(fdata, Fnt, Brushes.White, xwk1, ywk1)
                 If Se > 0 Then
-                    gr.DrawString(fdata, Fnt, Blu, xel, yel)
+                    gr.DrawString(fdata, Fnt, redBrush, xel, yel)
                 Else
-                    gr.DrawString(fdata, Fnt, Blus, xel, yel)
+                    gr.DrawString(fdata, Fnt, blueBrush, xel, yel)
                 End If
             Next k1
         End If
-        pen.Dispose() : pen2.Dispose() : Fnt.Dispose() : Blu.Dispose() : Blus.Dispose()
+        pen.Dispose() : pen2.Dispose() : Fnt.Dispose() : redBrush.Dispose() : blueBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -530,7 +530,7 @@ Public Class RotFVPos3
     Private Sub DrawExecute(ByRef gr As Graphics)
         Dim ton As String = ""
         Dim fdata As String
-        Dim is1, ismlre, kk As Integer
+        Dim is1, ip, kk As Integer
         Dim LXmodel, Rmax, smax, smin, Ratio As Single
         Dim dpi_x As Single = gr.DpiX
         Dim dpi_y As Single = gr.DpiY
@@ -547,11 +547,11 @@ Public Class RotFVPos3
             For is1 = 1 To 3
                 CenterPos(is1) = 0.5 * (AxisMin(is1) + AxisMax(is1))
             Next is1
-            For ismlre = 1 To Npoint
-                Xmodel(ismlre) = Xnew(ismlre) - CenterPos(1)
-                Ymodel(ismlre) = Ynew(ismlre) - CenterPos(2)
-                Zmodel(ismlre) = Znew(ismlre) - CenterPos(3)
-            Next ismlre
+            For ip = 1 To Npoint
+                Xmodel(ip) = Xnew(ip) - CenterPos(1)
+                Ymodel(ip) = Ynew(ip) - CenterPos(2)
+                Zmodel(ip) = Znew(ip) - CenterPos(3)
+            Next ip
             ' A rectangle zoom (KmouseDrag 1) keeps the current rotation. Other rebuilds reset the
             ' view to ZRotate.
             If KmouseDrag = 0 Then

@@ -112,14 +112,14 @@ Public Class RotFVPos5
             Select Case KindPost
                 Case 4
                 Case 1
-                    Dim RotFVPos1 As New RotFVPos6()
-                    RotFVPos1.Show()
+                    Dim RotFVPos6 As New RotFVPos6()
+                    RotFVPos6.Show()
                 Case 2
-                    Dim RotFVPos1 As New RotFVPos3()
-                    RotFVPos1.Show()
+                    Dim RotFVPos3 As New RotFVPos3()
+                    RotFVPos3.Show()
                 Case 3
-                    Dim RotFvpos9 As New RotFVPos9()
-                    RotFvpos9.Show()
+                    Dim RotFVPos9 As New RotFVPos9()
+                    RotFVPos9.Show()
                 Case 5
                     Dim RotFVPos7 As New RotFVPos7()
                     RotFVPos7.Show()
@@ -189,8 +189,8 @@ Public Class RotFVPos5
             '
         Else              'No Data
             ' When the file can't be read, the dialog returns to RotFVPost.
-            Dim FlexFVPost As New RotFVPost()
-            FlexFVPost.Show()
+            Dim RotFVPost As New RotFVPost()
+            RotFVPost.Show()
             Me.Close()
         End If
     End Sub

@@ -1336,10 +1336,10 @@ Public Class RotFVPos6
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
-        Dim File2 As MouseShift
+        Dim MouseWin As MouseShift
 
-        File2 = New MouseShift
-        File2.Show()
+        MouseWin = New MouseShift
+        MouseWin.Show()
     End Sub
 
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click

@@ -159,7 +159,7 @@ Public Class RotFVPos9
         Dim e1, e2, i, j As Integer
         Dim xm(2), ym(2) As Single
         Dim xsc, ysc, wx, wy, Lx, Rxy, ys, dw, xc As Single
-        Dim KS As Color
+        Dim fcol As Color
         Dim pen As New Pen(Color.Black, 2)
         Dim dpix, dpiy As Single
 
@@ -243,8 +243,8 @@ Public Class RotFVPos9
                 ym(j) = ys
             Next j
             ' 色の設定
-            Call ColorSet(NumMat(e1), KS)
-            pen.Color = KS
+            Call ColorSet(NumMat(e1), fcol)
+            pen.Color = fcol
             gr.DrawLine(pen, xm(1), ym(1), xm(2), ym(2))
         Next e1
 

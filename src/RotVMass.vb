@@ -80,7 +80,7 @@ Public Class RotVMass
         Dim SecArea, xcom, ElemL As Single
         Dim Rho As Single
         Dim Dia, Tube As Single
-        Dim mm1, Isum As Single
+        Dim mm1, mm As Single
         '*
         For KN = 1 To Nelem
             ' *** 材料番号 ***
@@ -110,8 +110,8 @@ Public Class RotVMass
             WTotal = WTotal + mm1
             ' The element's mass is placed at the midpoint, so nodes at 0.2 and 0.6 put it at 0.4.
             xcom = 0.5 * (Xdata(KN + 1) + Xdata(KN))
-            Isum = mm1 * xcom
-            Rmoment = Rmoment + Isum
+            mm = mm1 * xcom
+            Rmoment = Rmoment + mm
         Next
         '
     End Sub
@@ -175,14 +175,14 @@ Public Class RotVMass
         '*
         Dim KP, N, LN As Integer
         Dim mm As Single
-        Dim Isum2 As Single
+        Dim WTsum As Single
         Dim I1, I2, Isum, WT, Eps As Single
         Dim Rout, Rin, Thick1, Thick2, ThickL As Single
         Dim PLR1 As Single
         '*
         For KP = 1 To Nwheel
             ' *** 合計値の初期化 ***
-            Isum2 = 0
+            WTsum = 0
             ' *** 判定ゼロを決定 ***
             Eps = WheelData(KP, 3) * 0.0001
             ' *** データの取り出し ***
@@ -242,13 +242,13 @@ Public Class RotVMass
                     Isum = I1 - I2
                     ' Each section uses the disc annulus formula with PLR1 as the density.
                     WT = PLR1 * Isum * ThickL
-                    Isum2 = Isum2 + WT
+                    WTsum = WTsum + WT
                 End If
             Next
-            WheelMass(KP) = Isum2
-            WTotal = WTotal + Isum2
+            WheelMass(KP) = WTsum
+            WTotal = WTotal + WTsum
             ' The summed wheel mass is placed at the single node KPwheel(KP).
-            mm = Isum2 * Xdata(KPwheel(KP))
+            mm = WTsum * Xdata(KPwheel(KP))
             Rmoment = Rmoment + mm
             '
         Next
