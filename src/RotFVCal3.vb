@@ -1150,7 +1150,7 @@ l0:				Next i
 	End Sub
 	Private Sub RotFVCal3_Load(ByVal sender As System.Object, _
 		ByVal e As System.EventArgs) Handles MyBase.Load
-		Dim ent, sg, sg2 As String, i, k, j, lf As Integer
+		Dim ent, sg, sg2 As String, i, k, j As Integer
 		Dim ipitx, kpitx, mp, krx, ia As Integer
 		Dim mt, ie, jq, jf, jt, ip, nconv, nx, ierror, Nbd As Integer
 		Dim revx, ddri, sa, rt, dt, epsx As Single
@@ -1189,7 +1189,7 @@ l0:				Next i
 		' and 100.
 		dri = 0 : ddri = 1 / (MeshRev + 1)
 		For krx = 0 To MeshRev
-			ia = 1 : TimCal(ia, sg2) : sg = "回転数ﾒｯｼｭNo." & Str(krx) & "   " & sg2
+			TimCal(1, sg2) : sg = "回転数ﾒｯｼｭNo." & Str(krx) & "   " & sg2
 			'[Graphics l] :プロｸﾞﾚｽのクリア
 			gx.Clear(Color.White)
 			g0.Clear(Color.White)
@@ -1304,7 +1304,7 @@ l0:				Next i
 		'--------------------
 		'      終了処理
 		'--------------------
-		lf = 1 : Call Rahm3VCom.TimCal(lf, sg2)
+		Call Rahm3VCom.TimCal(1, sg2)
 		ent = "END   " & sg2
 		SwK.WriteLine(ent) : SwK.Close()
 		gx.Clear(Color.White) : g0.Clear(Color.White)

@@ -129,10 +129,8 @@ Public Class RotFVCalc
     End Sub
 
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim Etitle As String
         Dim Dtitle As String
         Dtitle = ""
-        Etitle = ""
 
         ' The default report name is always rebuilt from the input file name, replacing an earlier
         ' choice.
@@ -142,9 +140,8 @@ Public Class RotFVCalc
         End If
 
         Rahm3VCom.KfileOK = 0
-        Etitle = "すべてのファイル(*.*)|*.*|計算結果ファイル(*."
 
-        SaveFileDialog1.Filter = Etitle + "rep)|*.rep"
+        SaveFileDialog1.Filter = "すべてのファイル(*.*)|*.*|計算結果ファイル(*.rep)|*.rep"
         SaveFileDialog1.FilterIndex = 2
         SaveFileDialog1.FileName = Rahm3VCom.Fy
         SaveFileDialog1.CreatePrompt = True

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The step before RotFVPos5 for every post-processing job: it names the model file Fm and the
+''' The step before RotFVPos5 for every 後処理 item: it names the model file Fm and the
 ''' result file Fy, loads the model that the result was computed from, and opens RotFVPos5.
 ''' </summary>
 Public Class RotFVPost

@@ -322,7 +322,6 @@ Public Class RotVMass
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim strbuf1, strbuf2 As String
         Dim strbuf3 As String = ""
         If Fm <> "" Then
             Call FileName(Fm, strbuf3)
@@ -331,9 +330,7 @@ Public Class RotVMass
         End If
         KfileOK = 0
         'ファイルの種類の指定
-        strbuf1 = "すべてのファイル(*.*)|*.*|"
-        strbuf2 = "計算結果ファイル(*."
-        SaveFileDialog1.Filter = strbuf1 & strbuf2 & "rep)|*.rep"
+        SaveFileDialog1.Filter = "すべてのファイル(*.*)|*.*|計算結果ファイル(*.rep)|*.rep"
         'ダイアログボックスに最初に表示するファイル名
         SaveFileDialog1.FilterIndex = 2
         SaveFileDialog1.FileName = Fz
