@@ -511,23 +511,23 @@ Public Class RotFVPos9
         If knum = 0 Then
             fxb = fb + ".jpg"
         Else
-            Dim instr As String
+            Dim buf As String
             If knum < 10 Then
-                instr = "_000" + LTrim(Str(knum))
+                buf = "_000" + LTrim(Str(knum))
             ElseIf knum < 100 Then
-                instr = "_00" + LTrim(Str(knum))
+                buf = "_00" + LTrim(Str(knum))
             ElseIf knum < 1000 Then
-                instr = "_0" + LTrim(Str(knum))
+                buf = "_0" + LTrim(Str(knum))
             ElseIf knum < 10000 Then
-                instr = "_" + LTrim(Str(knum))
+                buf = "_" + LTrim(Str(knum))
             Else
                 kh = -1
-                instr = "画像枚数オーバーのため、出力終了！"
-                MsgBox(instr, , "画像数エラー")
+                buf = "画像枚数オーバーのため、出力終了！"
+                MsgBox(buf, , "画像数エラー")
                 Label8.Visible = False
                 Exit Sub
             End If
-            fxb = fb + instr + ".jpg"
+            fxb = fb + buf + ".jpg"
         End If
 
     End Sub
@@ -984,16 +984,16 @@ Public Class RotFVPos9
                         Ymouse(1) = Ymouse(0)
                         Xmouse(2) = Xmb
                         Ymouse(2) = Ymb
-                        Dim dmesg As Integer
+                        Dim kch As Integer
                         If Xmouse(1) > Xmouse(2) Then
-                            dmesg = Xmouse(1)
+                            kch = Xmouse(1)
                             Xmouse(1) = Xmouse(2)
-                            Xmouse(2) = dmesg
+                            Xmouse(2) = kch
                         End If
                         If Ymouse(1) > Ymouse(2) Then
-                            dmesg = Ymouse(1)
+                            kch = Ymouse(1)
                             Ymouse(1) = Ymouse(2)
-                            Ymouse(2) = dmesg
+                            Ymouse(2) = kch
                         End If
                         XYfocus.X = Xmouse(1)
                         XYfocus.Y = Ymouse(1)
@@ -1009,8 +1009,8 @@ Public Class RotFVPos9
     End Sub
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, _
         ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
-        Dim dmesg As Integer
-        Dim Lengh, kx1, ky1, kx2, ky2 As Single
+        Dim Ret As Integer
+        Dim Lsum, kx1, ky1, kx2, ky2 As Single
         Dim TmatZ1(4, 4) As Single
         Dim ik1, ik2, j, devx, devy, ikind, Ksure As Integer
         Dim RotAngle As Single
@@ -1051,15 +1051,15 @@ Public Class RotFVPos9
                         ' Comparing the end-point sums with the box size tests the drag midpoint
                         ' against the centre. Above the centre gives 2 on the left and 1 on the
                         ' right; below gives 3 on the left and 4 on the right.
-                        Lengh = Xmouse(1) + Xmouse(2)
+                        Lsum = Xmouse(1) + Xmouse(2)
                         If Ymouse(1) + Ymouse(2) < PictureBox1.Height Then
-                            If Lengh < PictureBox1.Width Then
+                            If Lsum < PictureBox1.Width Then
                                 ikind = 2
                             Else
                                 ikind = 1
                             End If
                         Else
-                            If Lengh < PictureBox1.Width Then
+                            If Lsum < PictureBox1.Width Then
                                 ikind = 3
                             Else
                                 ikind = 4
@@ -1097,9 +1097,9 @@ Public Class RotFVPos9
                 kx1 = Xmouse(1) : ky1 = Ymouse(1)
                 kx2 = Xmouse(2) : ky2 = Ymouse(2)
                 If e.Button = Windows.Forms.MouseButtons.Left Then
-                    dmesg = MsgBox("選択領域を拡大しますか？", _
+                    Ret = MsgBox("選択領域を拡大しますか？", _
                         MsgBoxStyle.YesNo, "画像の拡大")
-                    If dmesg = vbYes Then
+                    If Ret = vbYes Then
                         ' Converts displayed coordinates back to bitmap coordinates. Example:
                         ' DrawRatio 2, Xmove -100 and a click at 300 give 200.
                         Xmouse(1) = (kx1 - Xmove) / DrawRatio
